@@ -15,6 +15,10 @@ Public NotInheritable Class Action
     Public Shared ShowRssFeeds As Action = New Action("Show Rss Feeds")
     Public Shared FullScreen As Action = New Action("Full Screen")
     Public Shared NormalScreen As Action = New Action("Normal Screen")
+    ''' <summary>
+    ''' No action: the blank entry of GestureConfigItem. It is not in Items, so a user never picks it.
+    ''' </summary>
+    Public Shared None As Action = New Action("")
     Public Shared Items As New List(Of Action)
     ''' <summary>
     ''' Shared field initializers run before this body, so every field added here is already

@@ -294,6 +294,10 @@ Public NotInheritable Class Main
     End Property
 
     Private Sub mnuWindowAddTabUsingLink_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuWindowAddTabUsingLink.Click
+        DoCreateNewTabUsingLink()
+    End Sub
+
+    Public Sub DoCreateNewTabUsingLink()
         Try
             ' Pro copies have no limit. Registered copies are refused with three or more tabs
             ' open, unregistered ones with two or more. The tab itself is created later through
@@ -1125,6 +1129,9 @@ Public NotInheritable Class Main
         btnRefresh.ToolTipText = "Refresh"
 
         Me.Controls.Add(tbrNav)
+        ' Here the toolbar is a control on the form, not part of the device's menu bar: in front
+        ' of the browser it stays visible.
+        tbrNav.BringToFront()
 
     End Sub
 
@@ -1474,6 +1481,7 @@ Public NotInheritable Class Main
                         .FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
                         .Menu = .mnuMain
                         .Controls.Add(.tbrNav)
+                        .tbrNav.BringToFront()
                         .WindowState = FormWindowState.Normal
                         ' Leaving full screen restores the fixed 240x268 size, the same as the
                         ' designer's ClientSize.

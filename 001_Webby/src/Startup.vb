@@ -10,7 +10,7 @@ Module Startup
         Application.Run(MainForm)
 
         ' Application.Run blocks, so this runs only after the main window closes.
-        If (UserSettings.CurrentInstance().RemoveTemporaryFilesOnExit()) Then
+        If (UserSettings.CurrentInstance().RemoveTemporaryFilesOnExit) Then
             BrowserServices.DoCleanupTemporaryFiles()
         End If
     End Sub
