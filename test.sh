@@ -3,7 +3,8 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 bash build.sh
-export MONO_IOMAP=all MONO_BROWSER_ENGINE=webkit VSTEST_CONNECTION_TIMEOUT=120
+# The test host runs from another folder: the native coredll stand-in is found on the library path.
+export LD_LIBRARY_PATH="$PWD/001_Webby/tests/bin/Debug/net48" MONO_IOMAP=all MONO_BROWSER_ENGINE=webkit VSTEST_CONNECTION_TIMEOUT=120
 if [ -z "${DISPLAY:-}" ]; then
     xvfb-run -a dotnet test Webby.slnx --no-build
 else

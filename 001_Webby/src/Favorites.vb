@@ -85,7 +85,8 @@ Public Class Favorites
 
             Return Nothing
         End Try
-        Return sMyPath
+        ' The native call ends the path with a NUL; the rest of the buffer is padding.
+        Return sMyPath.Split(Chr(0))(0)
     End Function
 
     Private Enum ceFolders As Integer

@@ -27,7 +27,7 @@ Public Class PromptForFavoriteDetails
         For Each sDir As String In Directory.GetDirectories(FavouriteFolderPath)
             Dim s As String
             s = sDir.Replace(FavouriteFolderPath, "")
-            s = s.Replace("\", "")
+            s = s.Replace(Path.DirectorySeparatorChar, "")
             Me.cboFolders.Items.Add(s)
         Next
 
