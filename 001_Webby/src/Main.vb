@@ -1129,9 +1129,9 @@ Public NotInheritable Class Main
         btnRefresh.ToolTipText = "Refresh"
 
         Me.Controls.Add(tbrNav)
-        ' Here the toolbar is a control on the form, not part of the device's menu bar: in front
-        ' of the browser it stays visible.
-        tbrNav.BringToFront()
+        ' Here the toolbar is a control on the form, not part of the device's menu bar: the
+        ' browser fills the room the docked toolbar leaves.
+        Browser.Dock = DockStyle.Fill
 
     End Sub
 
@@ -1481,7 +1481,6 @@ Public NotInheritable Class Main
                         .FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
                         .Menu = .mnuMain
                         .Controls.Add(.tbrNav)
-                        .tbrNav.BringToFront()
                         .WindowState = FormWindowState.Normal
                         ' Leaving full screen restores the fixed 240x268 size, the same as the
                         ' designer's ClientSize.

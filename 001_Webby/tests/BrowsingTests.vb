@@ -1,0 +1,70 @@
+Imports System.IO
+
+''' <summary>
+''' Browsing through Main with the HTML control stand-in (mono-webkit) loaded, on pages given as
+''' file addresses: the registration page, an address, back and forward, a failed fetch.
+''' </summary>
+<Collection("Settings")>
+Public Class BrowsingTests
+    Implements IDisposable
+
+    Private ReadOnly msFolder As String = Path.Combine(Path.GetTempPath(), "webby-pages-" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly moMain As Main
+
+    Public Sub New()
+        Directory.CreateDirectory(msFolder)
+        File.WriteAllText(Path.Combine(msFolder, "a.html"), "<html><title>A</title><body>Alpha <a href=""b.html"">to B</a></body></html>")
+        File.WriteAllText(Path.Combine(msFolder, "b.html"), "<html><title>B</title><body>Bravo</body></html>")
+        UserSettings.CurrentInstance().FitToScreenMode = "Off"
+        moMain = New Main
+        moMain.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        moMain.DoCloseAllTabs()
+        Directory.Delete(msFolder, True)
+    End Sub
+
+    Private Function Page(ByVal name As String) As String
+        Return New Uri(Path.Combine(msFolder, name)).ToString
+    End Function
+
+    Private Sub WaitFor(ByVal url As String)
+        Assert.True(PumpUntil(Function() moMain.Browser.Url IsNot Nothing AndAlso moMain.Browser.Url.ToString = url AndAlso moMain.Browser.DocumentText.Contains("</html>")), "no page " & url)
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub StartShowsTheRegistrationPage()
+        Assert.Contains("Unregistered Copy", moMain.Browser.DocumentText)
+        Assert.Contains(moMain, Main.BrowserForms)
+    End Sub
+
+    <Fact>
+    Public Sub AddressLoadsAndBackAndForwardFollowTheHistory()
+        moMain.GoAndWait(Page("a.html"))
+        Assert.Equal(Page("a.html"), moMain.CurrentUrl)
+        Assert.Contains("Alpha", moMain.Browser.DocumentText)
+        moMain.GoAndWait(Page("b.html"))
+        Assert.Equal("b", moMain.Text)
+        Popup(moMain.mnuGo)
+        Assert.True(moMain.mnuGoBack.Enabled)
+        Assert.False(moMain.mnuGoForward.Enabled)
+
+        moMain.GoBack()
+        WaitFor(Page("a.html"))
+        Popup(moMain.mnuGo)
+        Assert.True(moMain.mnuGoForward.Enabled)
+        moMain.GoForward()
+        WaitFor(Page("b.html"))
+        ' Moving through the history does not record the pages again.
+        Assert.Equal(Page("a.html") & vbCrLf & Page("b.html") & vbCrLf, GetType(Main).GetField("moHistory", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(moMain).ToString)
+    End Sub
+
+    <Fact>
+    Public Sub FailedFetchStillCompletesWithAnErrorPage()
+        moMain.GoAndWait(Page("missing.html"))
+        Assert.Contains("Cannot open", moMain.Browser.DocumentText)
+    End Sub
+
+End Class
