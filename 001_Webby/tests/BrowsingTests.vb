@@ -16,8 +16,18 @@ Public Class BrowsingTests
         File.WriteAllText(Path.Combine(msFolder, "a.html"), "<html><title>A</title><body>Alpha <a href=""b.html"">to B</a></body></html>")
         File.WriteAllText(Path.Combine(msFolder, "b.html"), "<html><title>B</title><body>Bravo</body></html>")
         UserSettings.CurrentInstance().FitToScreenMode = "Off"
+        UserSettings.CurrentInstance().Home = Page("a.html")
+        UserSettings.CurrentInstance().DoSave()
         moMain = New Main
         moMain.Show()
+    End Sub
+
+    ''' <summary>
+    ''' The first activation of the only tab opens the first page: the home page once it is set.
+    ''' </summary>
+    Private Sub Activate()
+        CallPrivate(moMain, "OnActivated", EventArgs.Empty)
+        WaitFor(Page("a.html"))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -35,13 +45,16 @@ Public Class BrowsingTests
     End Sub
 
     <Fact>
-    Public Sub StartShowsTheRegistrationPage()
+    Public Sub StartShowsTheRegistrationPageThenTheHomePage()
         Assert.Contains("Unregistered Copy", moMain.Browser.DocumentText)
         Assert.Contains(moMain, Main.BrowserForms)
+        Activate()
+        Assert.Equal(Page("a.html"), moMain.CurrentUrl)
     End Sub
 
     <Fact>
     Public Sub AddressLoadsAndBackAndForwardFollowTheHistory()
+        Activate()
         moMain.GoAndWait(Page("a.html"))
         Assert.Equal(Page("a.html"), moMain.CurrentUrl)
         Assert.Contains("Alpha", moMain.Browser.DocumentText)
@@ -58,11 +71,12 @@ Public Class BrowsingTests
         moMain.GoForward()
         WaitFor(Page("b.html"))
         ' Moving through the history does not record the pages again.
-        Assert.Equal(Page("a.html") & vbCrLf & Page("b.html") & vbCrLf, GetType(Main).GetField("moHistory", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(moMain).ToString)
+        Assert.Equal(Page("a.html") & vbCrLf & Page("a.html") & vbCrLf & Page("b.html") & vbCrLf, GetType(Main).GetField("moHistory", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(moMain).ToString)
     End Sub
 
     <Fact>
     Public Sub FailedFetchStillCompletesWithAnErrorPage()
+        Activate()
         moMain.GoAndWait(Page("missing.html"))
         Assert.Contains("Cannot open", moMain.Browser.DocumentText)
     End Sub
