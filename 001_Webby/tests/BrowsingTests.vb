@@ -81,4 +81,74 @@ Public Class BrowsingTests
         Assert.Contains("Cannot open", moMain.Browser.DocumentText)
     End Sub
 
+    <Fact>
+    Public Sub HomeSearchStopAndRefresh()
+        Activate()
+        UserSettings.CurrentInstance().SearchUrl = Page("b.html")
+        moMain.GoAndWait(Page("b.html"))
+        moMain.GoHome()
+        WaitFor(Page("a.html"))
+        moMain.GoSearch()
+        WaitFor(Page("b.html"))
+        File.WriteAllText(Path.Combine(msFolder, "b.html"), "<html><title>B</title><body>Bravo again</body></html>")
+        moMain.DoReload()
+        Assert.True(PumpUntil(Function() moMain.Browser.DocumentText.Contains("Bravo again")))
+        ' Stop ends the load: the page asked for never arrives.
+        moMain.CurrentUrl = Page("a.html")
+        moMain.GoStop()
+        Assert.False(PumpUntil(Function() moMain.Browser.DocumentText.Contains("Alpha"), 1000))
+        Assert.Equal(Page("b.html"), moMain.CurrentUrl)
+    End Sub
+
+    <Fact>
+    Public Sub LayoutMenuListsEveryProviderAndAChangeReloadsThePage()
+        Activate()
+        Popup(moMain.mnuView)
+        Dim oLayouts = moMain.mnuViewFitToScreen.MenuItems.Cast(Of MenuItem).Where(Function(m) m.Text <> "-")
+        Assert.Equal(MicroBrowser.CurrentInstance().Keys.OrderBy(Function(k) k), oLayouts.Select(Function(m) m.Text).OrderBy(Function(k) k))
+        Assert.Equal("Off", oLayouts.Single(Function(m) m.Checked).Text)
+        File.WriteAllText(Path.Combine(msFolder, "a.html"), "<html><body>Alpha again</body></html>")
+        oLayouts.Single(Function(m) m.Text = "Desktop").PerformClick()
+        Assert.True(PumpUntil(Function() moMain.Browser.DocumentText.Contains("Alpha again")))
+        Assert.Equal("Desktop", New UserSettings().DoGet("FitToScreenMode", ""))
+        Popup(moMain.mnuView)
+        Assert.True(moMain.mnuViewFitToScreen.MenuItems.Cast(Of MenuItem).Single(Function(m) m.Text = "Desktop").Checked)
+    End Sub
+
+    <Fact>
+    Public Sub TextSizeIsCheckedAndKeptForTheNextStart()
+        moMain.mnuTextSizeLarger.PerformClick()
+        Assert.True(moMain.mnuTextSizeLarger.Checked)
+        Assert.False(moMain.mnuTextSizeSmallest.Checked)
+        Dim oRead As New UserSettings
+        oRead.DoRead()
+        Assert.Equal(MyWebBrowser.TextSize.Large, oRead.TextSize)
+        Assert.Equal(MyWebBrowser.TextSize.Large, moMain.Browser.ZoomLevel)
+    End Sub
+
+    <Fact>
+    Public Sub FullScreenHidesMenuAndToolbarAndTheCornerBringsThemBack()
+        moMain.mnuViewFullScreen.PerformClick()
+        Assert.Null(moMain.Menu)
+        Assert.DoesNotContain(moMain.tbrNav, moMain.Controls.Cast(Of Control))
+        Assert.True(moMain.pnlFullScreen.Visible)
+        CallPrivate(moMain.pnlFullScreen, "OnClick", EventArgs.Empty)
+        Assert.NotNull(moMain.Menu)
+        Assert.Contains(moMain.tbrNav, moMain.Controls.Cast(Of Control))
+        Assert.False(moMain.pnlFullScreen.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub CopyAddressAndViewSource()
+        Activate()
+        moMain.mnuCopyAddressToClipboard.PerformClick()
+        Assert.Equal(Page("a.html"), Clipboard.GetText())
+        moMain.mnuViewSource.PerformClick()
+        Dim oSource As ViewSource = Application.OpenForms.OfType(Of ViewSource).Single()
+        Assert.Contains("Alpha <a href=""b.html"">", oSource.txtSource.Text)
+        oSource.mnuCopy.PerformClick()
+        Assert.Contains("Alpha <a href=""b.html"">", Clipboard.GetText())
+        oSource.Close()
+    End Sub
+
 End Class

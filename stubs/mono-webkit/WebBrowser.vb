@@ -175,11 +175,11 @@ Namespace Mono.WebKit
 
 #Region "Navigation"
         Public Sub Go(ByVal url As String) Implements INavigation.Go
-            mLoad(url, True)
+            mLoad(url, True, True)
         End Sub
 
         Public Sub Go(ByVal url As String, ByVal flags As LoadFlags) Implements INavigation.Go
-            mLoad(url, True)
+            mLoad(url, True, True)
         End Sub
 
         Public Sub Go(ByVal index As Integer) Implements INavigation.Go
@@ -193,7 +193,7 @@ Namespace Mono.WebKit
             Dim iTarget As Integer = If(relative, miHistoryIndex + index, index)
             If iTarget < 0 OrElse iTarget >= moHistory.Count Then Exit Sub
             miHistoryIndex = iTarget
-            mLoad(moHistory(iTarget), False)
+            mLoad(moHistory(iTarget), False, True)
         End Sub
 
         Public Function Back() As Boolean Implements INavigation.Back
@@ -226,8 +226,13 @@ Namespace Mono.WebKit
             End Get
         End Property
 
+        ''' <summary>
+        ''' Fetches the page again and draws it, raising no load events, as the device's control does
+        ''' on a refresh. Mono refreshes a control whenever its form is enabled or disabled, as
+        ''' around every dialog.
+        ''' </summary>
         Public Sub Reload() Implements INavigation.Reload
-            If moDocument.UrlOfDocument <> "about:blank" Then mLoad(moDocument.UrlOfDocument, False)
+            If moDocument.UrlOfDocument <> "about:blank" Then mLoad(moDocument.UrlOfDocument, False, False)
         End Sub
 
         Public Sub Reload(ByVal option1 As ReloadOption) Implements INavigation.Reload
@@ -241,35 +246,36 @@ Namespace Mono.WebKit
         ''' <summary>
         ''' LoadStarted (a cancel stops there), then the fetch on a worker thread; back on the
         ''' control's thread, LoadCommited, the document, then LoadFinished unless a handler
-        ''' stopped the load.
+        ''' stopped the load. Without raiseEvents only the document is replaced.
         ''' </summary>
-        Private Sub mLoad(ByVal url As String, ByVal addToHistory As Boolean)
+        Private Sub mLoad(ByVal url As String, ByVal addToHistory As Boolean, ByVal raiseEvents As Boolean)
             Dim oStarted As New LoadStartedEventArgs(url, "")
-            RaiseEvent LoadStarted(Me, oStarted)
+            If raiseEvents Then RaiseEvent LoadStarted(Me, oStarted)
             If oStarted.Cancel Then Exit Sub
             If addToHistory Then
                 moHistory.RemoveRange(miHistoryIndex + 1, moHistory.Count - miHistoryIndex - 1)
                 moHistory.Add(url)
                 miHistoryIndex = moHistory.Count - 1
             End If
-            miLoad += 1
+            ' A refresh does not overtake a load under way; a load started later drops it.
+            If raiseEvents Then miLoad += 1
             Dim iLoad As Integer = miLoad
             Threading.ThreadPool.QueueUserWorkItem(
                 Sub()
                     Dim sHtml As String = mFetch(url)
                     Dim oControl As Control = moControl
                     If oControl IsNot Nothing AndAlso oControl.IsHandleCreated Then
-                        oControl.BeginInvoke(New MethodInvoker(Sub() mLoaded(iLoad, url, sHtml)))
+                        oControl.BeginInvoke(New MethodInvoker(Sub() mLoaded(iLoad, url, sHtml, raiseEvents)))
                     End If
                 End Sub)
         End Sub
 
-        Private Sub mLoaded(ByVal load As Integer, ByVal url As String, ByVal html As String)
+        Private Sub mLoaded(ByVal load As Integer, ByVal url As String, ByVal html As String, ByVal raiseEvents As Boolean)
             If load <> miLoad Then Exit Sub
-            RaiseEvent LoadCommited(Me, New LoadCommitedEventArgs(url))
+            If raiseEvents Then RaiseEvent LoadCommited(Me, New LoadCommitedEventArgs(url))
             moDocument.DoSet(url, html)
             mRepaint()
-            If load <> miLoad Then Exit Sub
+            If load <> miLoad OrElse Not raiseEvents Then Exit Sub
             RaiseEvent LoadFinished(Me, New LoadFinishedEventArgs(url))
         End Sub
 
