@@ -3,9 +3,11 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 bash build.sh
-# The tests keep their settings (Mono's registry), favourites and cache in a home of their own.
+# The tests keep their settings (Mono's registry, the user's and the machine's), favourites and cache
+# in a home of their own.
 # The test host runs from another folder: the native coredll stand-in is found on the library path.
 export DOTNET_CLI_HOME="${DOTNET_CLI_HOME:-$HOME}" HOME="$(mktemp -d)"
+export MONO_REGISTRY_PATH="$HOME/registry"
 export LD_LIBRARY_PATH="$PWD/001_Webby/tests/bin/Debug/net48" MONO_IOMAP=all MONO_BROWSER_ENGINE=webkit VSTEST_CONNECTION_TIMEOUT=120
 if [ -z "${DISPLAY:-}" ]; then
     xvfb-run -a dotnet test Webby.slnx --no-build

@@ -56,7 +56,9 @@ Public Class About
     Public UrlRedirect As String = ""
     Private Sub lnkChrisPayne_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkChrisPayne.Click
         UrlRedirect = "http://www.mobilebrowser.example/InMemory.htm"
-        Me.Close()
+        ' Closed once the link's mouse handling has returned: Mono still runs it after Click, and
+        ' it failed on the disposed link.
+        Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
     End Sub
     Private Sub lnkUpgrade_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkUpgrade.Click
         Select Case MsgBox("In order to upgrade to Webby Pro you must must purchase an upgrade code.  Do you have this upgrade code?", MsgBoxStyle.YesNoCancel)

@@ -65,7 +65,9 @@ Public Class RssReader
                     sbContent.Append(sDescr)
                     sbContent.Append("</subscript></B>")
                     sbContent.Append("<HR>")
-                ElseIf xtr.NodeType = XmlNodeType.Element And xtr.Name.ToLower = "item" Then
+                End If
+                ' The channel's elements are read up to the next one, which may be the first item.
+                If xtr.NodeType = XmlNodeType.Element And xtr.Name.ToLower = "item" Then
                     Dim sTitle As String = ""
                     Dim sLink As String = ""
                     Dim sDescr As String = ""

@@ -12,7 +12,9 @@ Public Class RssView
             If Me.lstRss.SelectedIndices.Count < 1 Then Return
 
             Me.Mommy.Browser.Url = New System.Uri(Me.moCurrentItem.GetLocalPath)
-            Me.Close()
+            ' Closed once the list's mouse handling has returned: Mono still runs it after the
+            ' context menu, and it failed on the disposed list.
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         Catch ex As Exception
             Aer.ReportEx(ex)
         End Try

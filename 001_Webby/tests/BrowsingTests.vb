@@ -16,8 +16,11 @@ Public Class BrowsingTests
         File.WriteAllText(Path.Combine(msFolder, "a.html"), "<html><title>A</title><body>Alpha <a href=""b.html"">to B</a></body></html>")
         File.WriteAllText(Path.Combine(msFolder, "b.html"), "<html><title>B</title><body>Bravo</body></html>")
         UserSettings.CurrentInstance().FitToScreenMode = "Off"
+        UserSettings.CurrentInstance().MessageTime = 60
         UserSettings.CurrentInstance().Home = Page("a.html")
         UserSettings.CurrentInstance().DoSave()
+        ' Each test starts as the program does, before any close-all.
+        GetType(Main).GetField("mbCloseAllInProgress", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, False)
         moMain = New Main
         moMain.Show()
     End Sub
@@ -149,6 +152,53 @@ Public Class BrowsingTests
         oSource.mnuCopy.PerformClick()
         Assert.Contains("Alpha <a href=""b.html"">", Clipboard.GetText())
         oSource.Close()
+    End Sub
+
+    Private Function Tabs() As List(Of MenuItem)
+        Popup(moMain.mnuTabs)
+        Return moMain.mnuTabs.MenuItems.Cast(Of MenuItem).Where(Function(m) m.GetType.Name = "WinMenuItem").ToList
+    End Function
+
+    <Fact>
+    Public Sub NewTabOpensTheSamePageAndTabsSwitchAndClose()
+        Activate()
+        moMain.mnuWindowAdd.PerformClick()
+        Assert.Equal(2, Main.BrowserForms.Count)
+        Dim oTab As Main = Main.BrowserForms(1)
+        Assert.True(PumpUntil(Function() oTab.CurrentUrl = Page("a.html")))
+        Dim oItems = Tabs()
+        Assert.Equal(2, oItems.Count)
+        Assert.True(oItems(0).Checked)
+        oItems(1).PerformClick()
+        ' Closing the first tab hides it while another is open; it still counts.
+        moMain.mnuWindowCloseCurrent.PerformClick()
+        Assert.False(moMain.Visible)
+        Assert.Equal(2, Main.BrowserForms.Count)
+        oTab.mnuWindowCloseAll.PerformClick()
+        Assert.Empty(Main.BrowserForms)
+    End Sub
+
+    <Fact>
+    Public Sub NewTabUsingLinkOpensTheEarlierPageInANewTab()
+        Activate()
+        moMain.mnuWindowAddTabUsingLink.PerformClick()
+        ' The chosen link: this tab goes there, a new tab keeps the page it was on.
+        moMain.CurrentUrl = Page("b.html")
+        Assert.True(PumpUntil(Function() Main.BrowserForms.Count = 2))
+        Assert.True(PumpUntil(Function() Main.BrowserForms(1).CurrentUrl = Page("a.html")))
+        WaitFor(Page("b.html"))
+    End Sub
+
+    <Fact>
+    Public Sub SaveToFileTakesTheNextLinkAndGoesBack()
+        Activate()
+        moMain.mnuViewSaveToFile.PerformClick()
+        moMain.CurrentUrl = Page("b.html")
+        Assert.True(PumpUntil(Function() moMain.Controls.OfType(Of TimedMessageBoxFrame).Any(Function(f) f.Visible AndAlso f.Message.Contains("Saving link " & Page("b.html")))))
+        WaitFor(Page("a.html"))
+        ' What the save writes: the link's own bytes, under its type as the extension.
+        Assert.Equal(File.ReadAllBytes(Path.Combine(msFolder, "b.html")), BrowserServices.DoGetFileBytes(Page("b.html")))
+        Assert.Equal("html", BrowserServices.DoGetFileExtension(Page("b.html")))
     End Sub
 
 End Class

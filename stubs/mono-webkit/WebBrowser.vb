@@ -83,7 +83,7 @@ Namespace Mono.WebKit
         ''' <summary>
         ''' The folder that keeps each fetched document, recorded as the Cache shell folder.
         ''' </summary>
-        Public Shared ReadOnly CacheFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.InternetCache), "mono-webkit")
+        Public Shared ReadOnly CacheFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".cache", "mono-webkit")
 
         Private moControl As Control
         Private ReadOnly moDocument As New Document

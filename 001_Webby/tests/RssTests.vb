@@ -1,0 +1,85 @@
+Imports System.IO
+
+''' <summary>
+''' RSS feeds: a feed added by its address, rendered by RssReader into the feeds folder, and the
+''' subscriptions kept in subs.xml.
+''' </summary>
+<Collection("Settings")>
+Public Class RssTests
+    Implements IDisposable
+
+    Private ReadOnly msFeed As String = Path.Combine(Path.GetTempPath(), "webby-feed-" & Guid.NewGuid.ToString("N") & ".xml")
+
+    Public Sub New()
+        ' A feed whose first item follows the channel's description straight away.
+        File.WriteAllText(msFeed, "<?xml version=""1.0""?>" & vbLf & "<rss version=""2.0""><channel><title>Local News</title><link>http://news.test/</link>" &
+            "<description>Made here</description><item><title>First story</title><link>http://news.test/1</link><description>One</description></item>" &
+            "<item><title>Second story</title><link>http://news.test/2</link><description>Two</description></item></channel></rss>")
+        UserSettings.CurrentInstance().FitToScreenMode = "Off"
+        RssSubscription.Instance().Items.Clear()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RssSubscription.Instance().DoReset()
+        File.Delete(msFeed)
+    End Sub
+
+    Private ReadOnly Property FeedUrl() As String
+        Get
+            Return New Uri(msFeed).ToString
+        End Get
+    End Property
+
+    <Fact>
+    Public Sub AddedFeedIsKeptAndRenderedFromTheFeedsFolder()
+        Dim oItem = RssSubscription.Instance().DoAddUrl(FeedUrl)
+        Assert.Equal("Local News", oItem.Title)
+        Assert.Equal("http://news.test/", oItem.MainLink)
+        Assert.Equal("Made here", oItem.Description)
+        RssSubscription.Instance().DoSave()
+
+        Dim oRead As New RssSubscription
+        oRead.DoRead()
+        Assert.Equal(FeedUrl, oRead.Items.Single().RSSLink)
+
+        oItem.DoCreate()
+        Dim sPage As String = File.ReadAllText(oItem.GetLocalPath())
+        Assert.Contains("<TITLE>Local News</TITLE>", sPage)
+        Assert.Contains("First story", sPage)
+        Assert.Contains("Second story", sPage)
+        Assert.NotEqual("Pending", oItem.LastUpdateTime)
+    End Sub
+
+    <Fact>
+    Public Sub UnreadableFeedGivesAnErrorPage()
+        Dim oReader As New RssReader
+        Assert.True(oReader.DoGetHtml(New Uri(msFeed & ".missing").ToString, "", ""))
+        Assert.Contains("<TITLE>Error Reading Feed</TITLE>", oReader.Output)
+    End Sub
+
+    <Fact>
+    Public Sub UpdateWritesThePageAgainAndRemoveDropsTheFeed()
+        Dim oItem = RssSubscription.Instance().DoAddUrl(FeedUrl)
+        oItem.DoCreate()
+        ' RssReader leaves its response open until it is collected; the feed here is a file.
+        Dim sNewFeed As String = File.ReadAllText(msFeed).Replace("Second story", "Third story")
+        Assert.True(PumpUntil(Function()
+                                  GC.Collect()
+                                  GC.WaitForPendingFinalizers()
+                                  Try
+                                      File.WriteAllText(msFeed, sNewFeed)
+                                      Return True
+                                  Catch ex As IOException
+                                      Return False
+                                  End Try
+                              End Function))
+        Dim bUpdated As Boolean = False
+        AddHandler RssSubscription.Instance().ItemUpdated, Sub(i) bUpdated = True
+        oItem.DoRefresh()
+        Assert.True(PumpUntil(Function() bUpdated))
+        Assert.Contains("Third story", File.ReadAllText(oItem.GetLocalPath()))
+        RssSubscription.Instance().Items.Remove(oItem)
+        Assert.Empty(RssSubscription.Instance().Items)
+    End Sub
+
+End Class
