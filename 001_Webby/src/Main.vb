@@ -15,6 +15,7 @@ Public NotInheritable Class Main
     Private Shared mbFullScreen As Boolean = False
     Private msUrl As String
     Private moHistory As BrowserHistory
+    Private moExtenders As ExtenderManager = ExtenderManager.DoRead()
     ''' <summary>
     ''' Set by GoBack and GoForward for one navigation so it is not added to history again.
     ''' </summary>
@@ -458,6 +459,7 @@ Public NotInheritable Class Main
 
     Private Sub Browser_Navigated(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserNavigatedEventArgs) Handles Browser.Navigated
         Try
+            moExtenders.ExtenderWebbyWindow.OnNavigated(New WebbyExtend.WebbyWindow.NavigatedEventArgs With {.RealUrl = CurrentUrl, .ProcessedUrl = e.Url.ToString})
 
             ' first handle the name change
             If mbOpenNextUrlAsTab Then
@@ -508,6 +510,7 @@ Public NotInheritable Class Main
         Try
             mShowIdle()
             mbDocumentComplete = True
+            moExtenders.ExtenderWebbyWindow.OnDocumentComplete(EventArgs.Empty)
         Catch ex As Exception
             Aer.ReportEx(ex)
         End Try
@@ -993,6 +996,8 @@ Public NotInheritable Class Main
 
     Private Sub Main_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         BrowserForms.Remove(Me)
+        moExtenders.ExtenderWebbyWindow.OnClose(New WebbyExtend.WebbyWindow.CloseEventArgs With {.BrowserForm = Me})
+        moExtenders.DoUnload()
     End Sub
 
     Private Sub Main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -1015,6 +1020,8 @@ Public NotInheritable Class Main
             mRefreshTextSizeMenu()
             Browser.DoRefreshTextSize()
             BrowserForms.Add(Me)
+            ' Extensions put their toolbars on this form and their items on the View menu.
+            moExtenders.DoLoad(Me, Me, mnuView)
 
             Dim sHtml As New Text.StringBuilder
 
