@@ -872,8 +872,9 @@ Public NotInheritable Class Main
                 pnlGestures.Location = New Drawing.Point(2, 17)
                 pnlGestures.Anchor = AnchorStyles.Left
             Case UserSettings.GesturePositions.Bottom
-                ' Bottom leaves 4 pixels below the panel.
-                pnlGestures.Location = New Point(CInt((Me.Width / 2) - (pnlGestures.Width / 2)), Me.Height - pnlGestures.Height - 4)
+                ' Bottom leaves 4 pixels below the panel. Here the form's height includes its menu
+                ' bar, so the client height is the one to measure from.
+                pnlGestures.Location = New Point(CInt((Me.Width / 2) - (pnlGestures.Width / 2)), Me.ClientSize.Height - pnlGestures.Height - 4)
                 pnlGestures.Anchor = AnchorStyles.Bottom
         End Select
 
@@ -1200,6 +1201,25 @@ Public NotInheritable Class Main
             moForm.Dispose()
             moForm = Nothing
 
+        End Sub
+
+        ''' <summary>
+        ''' Draws the trail so far and, once GetHelp answers with it, the help text. The first
+        ''' request only starts loading the help, and the next repaint shows it.
+        ''' </summary>
+        Private Sub moForm_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles moForm.Paint
+            Dim g As Drawing.Graphics = e.Graphics
+            Dim oHelpArgs As New GetHelpArgs
+            RaiseEvent GetHelp(Me, oHelpArgs)
+            If oHelpArgs.HelpText IsNot Nothing Then
+                g.DrawString(oHelpArgs.HelpText, moForm.Font, Brushes.Gray, 2, 2)
+            End If
+            ' The trail is kept in screen coordinates.
+            If moTrail IsNot Nothing AndAlso moTrail.Count > 1 Then
+                Using oPen As New Pen(Color.Red, 3)
+                    g.DrawLines(oPen, moTrail.ConvertAll(Function(oPoint) moForm.PointToClient(oPoint)).ToArray)
+                End Using
+            End If
         End Sub
 
         Private Sub tmrGestures_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrGestures.Tick
