@@ -6,7 +6,7 @@ Public Class AutomaticUpdate
 
     Public DownloadLocation As String = "http://www.mobilebrowser.example/"
     Public ServerFileUrl As String = DownloadLocation & BaseName & ".exe"
-    Public MainExe As String = Path.Combine(mGetExeDir, BaseName & ".Exe")
+    Public MainExe As String = Path.Combine(mGetExeDir, BaseName & ".exe")
     Public UpdateExe As String = Path.Combine(mGetExeDir, BaseName & UpdateExtension & ".exe")
     Public UpdateFile As String = Path.Combine(mGetExeDir, "update.txt")
 
