@@ -201,4 +201,42 @@ Public Class BrowsingTests
         Assert.Equal("html", BrowserServices.DoGetFileExtension(Page("b.html")))
     End Sub
 
+    <Fact>
+    Public Sub AddressDialogAddsHttpAndKeepsWhatWasEntered()
+        WhenShown(Of PromptForAddress)(
+            Sub(oPrompt)
+                oPrompt.cboUrl.Text = "127.0.0.1:1/page"
+                oPrompt.mnuOK.PerformClick()
+            End Sub)
+        moMain.mnuGoAddress.PerformClick()
+        Assert.True(PumpUntil(Function() moMain.CurrentUrl = "http://127.0.0.1:1/page"))
+        WhenShown(Of PromptForAddress)(
+            Sub(oPrompt)
+                Assert.Contains("http://127.0.0.1:1/page", oPrompt.cboUrl.Items.Cast(Of String))
+                oPrompt.cboUrl.Text = "example"
+                CallPrivate(oPrompt.lnkEnterWww, "OnClick", EventArgs.Empty)
+                CallPrivate(oPrompt.lnkEnterCom, "OnClick", EventArgs.Empty)
+                Assert.Equal("http://www.example.com", oPrompt.cboUrl.Text)
+                oPrompt.mnuCancel.PerformClick()
+            End Sub)
+        moMain.mnuGoAddress.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ArrowKeysPageTheBrowserThroughTheDevicesKeyboard()
+        SendKeystrokes.CurrentInstance.SendPageDown()
+        SendKeystrokes.CurrentInstance.SendPageUp()
+        SendKeystrokes.CurrentInstance.SendEndKey()
+    End Sub
+
+    <Fact>
+    Public Sub ErrorReportHoldsTheProblemAndWhereThingsAre()
+        Dim oReport As Xml.XmlDocument = Aer.mCreateErrorReport("Something failed", New InvalidOperationException("the detail"))
+        Assert.Equal("Something failed", oReport.SelectSingleNode("/aer/evt/@msg").Value)
+        Assert.Contains("InvalidOperationException: the detail", oReport.SelectSingleNode("/aer/evt/err").InnerText)
+        Assert.Equal("False", oReport.SelectSingleNode("/aer/app/@registered").Value)
+        Assert.Equal(Favorites.FavouritesFolder, oReport.SelectSingleNode("/aer/env/@fav").Value)
+        Assert.Equal(BrowserServices.TemporaryInternetFiles, oReport.SelectSingleNode("/aer/env/@tmp").Value)
+    End Sub
+
 End Class
