@@ -1,5 +1,5 @@
 #!/bin/bash
-# Builds everything and runs the tests under Mono, on an Xvfb display when none is set.
+# Builds everything and runs the tests under Mono, on an Xvfb display of its own when none is set.
 set -euo pipefail
 cd "$(dirname "$0")"
 bash build.sh
@@ -10,7 +10,11 @@ export DOTNET_CLI_HOME="${DOTNET_CLI_HOME:-$HOME}" HOME="$(mktemp -d)"
 export MONO_REGISTRY_PATH="$HOME/registry"
 export LD_LIBRARY_PATH="$PWD/001_Webby/tests/bin/Debug/net48" MONO_IOMAP=all MONO_BROWSER_ENGINE=webkit VSTEST_CONNECTION_TIMEOUT=120
 if [ -z "${DISPLAY:-}" ]; then
-    xvfb-run -a dotnet test Webby.slnx --no-build
-else
-    dotnet test Webby.slnx --no-build
+    # Xvfb writes its display number once it accepts connections.
+    Xvfb -displayfd 3 -screen 0 800x600x24 -nolisten tcp 3> "$HOME/display" 2> "$HOME/xvfb.log" &
+    xvfb=$!
+    trap 'kill $xvfb' EXIT
+    while [ ! -s "$HOME/display" ]; do sleep 0.1; done
+    export DISPLAY=":$(cat "$HOME/display")"
 fi
+dotnet test Webby.slnx --no-build
