@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Browsing through Main with the HTML control stand-in (mono-webkit) loaded, on pages given as
 ''' file addresses: the registration page, an address, back and forward, a failed fetch.

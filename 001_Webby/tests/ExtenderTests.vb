@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Extensions: the stored list read with the folder scan, written back, cleaned, and the SDK's
 ''' example loaded into a Main, its toolbar and menu item added and its navigation followed.

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' The Favs menu, built from the device's Favorites folder (coredll's shell folder), and a
 ''' shortcut added through Add To Favorites read back by the menu.

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' RSS feeds: a feed added by its address, rendered by RssReader into the feeds folder, and the
 ''' subscriptions kept in subs.xml.

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' View > Options as Main shows it, the blocked hosts it keeps, the registration code check in
 ''' About, and Delete Files on the engine's cache folder.

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Drives forms the way a user does: pumps messages, answers a dialog once it shows, and calls
 ''' the handlers that menu items are wired to.

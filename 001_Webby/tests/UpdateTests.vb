@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Net
-
 ''' <summary>
 ''' Check for updates against the update server stand-in, and the update cycle's stages through
 ''' AutomaticUpdate's own overridable steps.

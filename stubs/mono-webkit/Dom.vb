@@ -1,8 +1,6 @@
 ' The document of the HTML control stand-in (see WebBrowser.vb): its address, its title and its
 ' HTML, and the parts it is drawn as. DOM members that WebBrowser never calls throw
 ' NotSupportedException.
-Imports System.Net
-Imports System.Text.RegularExpressions
 
 Namespace Mono.WebKit
 

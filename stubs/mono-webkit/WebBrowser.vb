@@ -4,12 +4,6 @@
 ' with WebRequest, raises the load events in order, keeps the document, and draws it plainly on
 ' the control, its text with the tags taken out and each link on a line of its own; a click on a
 ' link navigates. Members that WebBrowser never calls throw NotSupportedException.
-Imports System.IO
-Imports System.Net
-Imports System.Reflection
-Imports System.Runtime.Remoting
-Imports System.Runtime.Remoting.Messaging
-Imports System.Runtime.Remoting.Proxies
 
 Namespace Mono.WebKit
 
