@@ -26,26 +26,36 @@ Namespace Mono.WebKit
         End Function
     End Class
 
+    ''' <summary>
+    ''' Stands for an interface that the target does not implement in code: each call goes to the
+    ''' target's member of the same name and signature, a member it lacks throws
+    ''' NotSupportedException, and handlers of events it never raises are not kept.
+    ''' </summary>
     Public Class EngineProxy
         Inherits RealProxy
         Implements IRemotingTypeInfo
 
-        Private ReadOnly moEngine As Engine
+        Private ReadOnly moTarget As Object
+        Private ReadOnly moInterface As Type
+
+        Public Sub New(ByVal target As Object, ByVal proxiedType As Type, ByVal asInterface As Type)
+            MyBase.New(proxiedType)
+            moTarget = target
+            moInterface = asInterface
+        End Sub
 
         Public Sub New(ByVal engine As Engine)
-            MyBase.New(GetType(WebBrowser))
-            moEngine = engine
+            Me.New(engine, GetType(WebBrowser), GetType(IWebBrowser))
         End Sub
 
         Public Property TypeName() As String Implements IRemotingTypeInfo.TypeName
 
         Public Function CanCastTo(ByVal fromType As Type, ByVal o As Object) As Boolean Implements IRemotingTypeInfo.CanCastTo
-            Return fromType Is GetType(IWebBrowser) OrElse fromType.IsAssignableFrom(GetType(WebBrowser))
+            Return fromType.IsAssignableFrom(moInterface) OrElse fromType.IsAssignableFrom(GetProxiedType())
         End Function
 
         ''' <summary>
-        ''' The construction answers with the proxy itself; a call goes to the Engine member of the
-        ''' same name and signature. Handlers of events that the engine never raises are not kept.
+        ''' The construction answers with the proxy itself.
         ''' </summary>
         Public Overrides Function Invoke(ByVal msg As IMessage) As IMessage
             Dim oCall As IMethodCallMessage = CType(msg, IMethodCallMessage)
@@ -53,7 +63,7 @@ Namespace Mono.WebKit
                 Dim oResponse As Type = GetType(IMessage).Assembly.GetType("System.Runtime.Remoting.Messaging.ConstructionResponse")
                 Return Activator.CreateInstance(oResponse, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, New Object() {GetTransparentProxy(), Nothing, oCall}, Nothing)
             End If
-            Dim oMethod As MethodInfo = GetType(Engine).GetMethod(oCall.MethodName, CType(oCall.MethodSignature, Type()))
+            Dim oMethod As MethodInfo = moTarget.GetType().GetMethod(oCall.MethodName, CType(oCall.MethodSignature, Type()))
             If oMethod Is Nothing Then
                 If oCall.MethodName.StartsWith("add_") OrElse oCall.MethodName.StartsWith("remove_") Then
                     Return New ReturnMessage(Nothing, Nothing, 0, oCall.LogicalCallContext, oCall)
@@ -61,7 +71,7 @@ Namespace Mono.WebKit
                 Return New ReturnMessage(New NotSupportedException(oCall.MethodName), oCall)
             End If
             Try
-                Return New ReturnMessage(oMethod.Invoke(moEngine, oCall.Args), Nothing, 0, oCall.LogicalCallContext, oCall)
+                Return New ReturnMessage(oMethod.Invoke(moTarget, oCall.Args), Nothing, 0, oCall.LogicalCallContext, oCall)
             Catch ex As TargetInvocationException
                 Return New ReturnMessage(ex.InnerException, oCall)
             End Try
@@ -143,7 +153,7 @@ Namespace Mono.WebKit
 
         Public ReadOnly Property Document() As IDocument
             Get
-                Return moDocument
+                Return moDocument.AsDocument
             End Get
         End Property
 
@@ -154,7 +164,7 @@ Namespace Mono.WebKit
         End Property
 
         Public Sub Render(ByVal html As String)
-            Render(html, moDocument.UrlOfDocument, "text/html")
+            Render(html, moDocument.Url, "text/html")
         End Sub
 
         Public Sub Render(ByVal data() As Byte)
@@ -226,7 +236,7 @@ Namespace Mono.WebKit
         ''' around every dialog.
         ''' </summary>
         Public Sub Reload() Implements INavigation.Reload
-            If moDocument.UrlOfDocument <> "about:blank" Then mLoad(moDocument.UrlOfDocument, False, False)
+            If moDocument.Url <> "about:blank" Then mLoad(moDocument.Url, False, False)
         End Sub
 
         Public Sub Reload(ByVal option1 As ReloadOption) Implements INavigation.Reload
@@ -334,7 +344,7 @@ Namespace Mono.WebKit
         Public Sub DoFollowLink(ByVal href As String)
             Dim oBase As Uri = Nothing
             Dim oTarget As Uri = Nothing
-            If Uri.TryCreate(moDocument.UrlOfDocument, UriKind.Absolute, oBase) AndAlso Uri.TryCreate(oBase, href, oTarget) Then
+            If Uri.TryCreate(moDocument.Url, UriKind.Absolute, oBase) AndAlso Uri.TryCreate(oBase, href, oTarget) Then
                 Go(oTarget.ToString())
             ElseIf Uri.TryCreate(href, UriKind.Absolute, oTarget) Then
                 Go(oTarget.ToString())
