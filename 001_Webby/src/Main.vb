@@ -382,8 +382,12 @@ Public NotInheritable Class Main
             ' walks a copy taken beforehand.
             Dim aBrowserForms() As Main = BrowserForms.ToArray
             For Each oChild As Form In aBrowserForms
-                If oChild IsNot exceptThisOne Then oChild.Close()
+                If oChild Is exceptThisOne Then Continue For
+                ' When a tab is kept, the first form, which Application.Run holds, is hidden
+                ' rather than closed, as Main_Closing does for it.
+                If exceptThisOne IsNot Nothing AndAlso oChild Is aBrowserForms(0) Then oChild.Hide() Else oChild.Close()
             Next
+            mbCloseAllInProgress = False
         Catch ex As Exception
             Aer.ReportEx(ex)
         End Try

@@ -17,8 +17,6 @@ Public Class BrowsingTests
         UserSettings.CurrentInstance().MessageTime = 60
         UserSettings.CurrentInstance().Home = Page("a.html")
         UserSettings.CurrentInstance().DoSave()
-        ' Each test starts as the program does, before any close-all.
-        GetType(Main).GetField("mbCloseAllInProgress", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, False)
         moMain = New Main
         moMain.Show()
     End Sub

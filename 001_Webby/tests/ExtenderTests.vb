@@ -71,7 +71,6 @@ Public Class ExtenderTests
     <Fact>
     Public Sub ExampleAddsItsToolbarAndMenuItemAndNavigatesTheTab()
         UserSettings.CurrentInstance().FitToScreenMode = "Off"
-        GetType(Main).GetField("mbCloseAllInProgress", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, False)
         Dim sPage As String = New Uri(Path.Combine(msFolder, "page.html")).ToString
         File.WriteAllText(Path.Combine(msFolder, "page.html"), "<html><body>Page</body></html>")
         Dim oMain As New Main

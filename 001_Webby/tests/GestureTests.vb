@@ -11,7 +11,6 @@ Public Class GestureTests
     Public Sub New()
         Gestures.DoReset()
         UserSettings.CurrentInstance().FitToScreenMode = "Off"
-        GetType(Main).GetField("mbCloseAllInProgress", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, False)
         moMain.Show()
     End Sub
 
@@ -78,6 +77,17 @@ Public Class GestureTests
         Assert.Single(Main.BrowserForms)
         Gesture("U")
         Assert.Equal(2, Main.BrowserForms.Count)
+    End Sub
+
+    <Fact>
+    Public Sub CloseAllButActiveOnASecondTabHidesTheFirstAndKeepsThisOne()
+        Gesture("U")
+        Dim oTab As Main = Main.BrowserForms(1)
+        CallPrivate(oTab, "moRec_GestureMade", Nothing, New Main.GestureRecogniser.GestureMadeArgs With {.Gesture = "UDL"})
+        Assert.False(moMain.IsDisposed)
+        Assert.False(moMain.Visible)
+        Assert.True(oTab.Visible)
+        Assert.Equal({moMain, oTab}, Main.BrowserForms)
     End Sub
 
     <Fact>

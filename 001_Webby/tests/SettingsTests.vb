@@ -12,7 +12,6 @@ Public Class SettingsTests
         UserSettings.CurrentInstance().DoReset()
         UserSettings.CurrentInstance().FitToScreenMode = "Off"
         Call New BlockedHosts().DoReset()
-        GetType(Main).GetField("mbCloseAllInProgress", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, False)
         moMain.Show()
     End Sub
 
