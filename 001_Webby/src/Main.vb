@@ -686,8 +686,18 @@ Public NotInheritable Class Main
     End Sub
 
     ''' <summary>
-    ''' KeyPreview is set on the form, so arrow keys arrive here first. They become page up and page
-    ''' down, with the browser focused so it receives them.
+    ''' Up and Down are dialog keys here: the form's dialog-key processing would take them for focus
+    ''' moves before any KeyDown, so they are handed to Main_KeyDown first.
+    ''' </summary>
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        If keyData <> Keys.Up AndAlso keyData <> Keys.Down Then Return MyBase.ProcessCmdKey(msg, keyData)
+        OnKeyDown(New KeyEventArgs(keyData))
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Up and Down, handed here by ProcessCmdKey, become page up and page down, with the browser
+    ''' focused so it receives them.
     ''' </summary>
     Private Sub Main_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try

@@ -4,13 +4,13 @@ Public Class SendKeystrokes
     ByVal Flags As Integer, ByVal dwExtraInfo As Integer)
 
     Const KEYEVENTF_KEYUP = &H2
-    Const VK_BACK = &H8
+    Const VK_PRIOR = &H21
     Const VK_NEXT = &H22
     Const VK_END = &H23
 
     Public Shared CurrentInstance As New SendKeystrokes
     Public Sub SendPageUp()
-        SendChar(VK_BACK)
+        SendChar(VK_PRIOR)
     End Sub
     Public Sub SendPageDown()
         SendChar(VK_NEXT)

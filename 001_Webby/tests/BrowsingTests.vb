@@ -219,10 +219,17 @@ Public Class BrowsingTests
     End Sub
 
     <Fact>
-    Public Sub ArrowKeysPageTheBrowserThroughTheDevicesKeyboard()
-        SendKeystrokes.CurrentInstance.SendPageDown()
-        SendKeystrokes.CurrentInstance.SendPageUp()
-        SendKeystrokes.CurrentInstance.SendEndKey()
+    Public Sub ArrowKeyGivenToTheFormFocusesTheBrowser()
+        Activate()
+        moMain.tbrNav.Focus()
+        Assert.True(PumpUntil(Function() moMain.tbrNav.Focused))
+        Dim oKeysDown As New List(Of Keys)
+        AddHandler moMain.KeyDown, Sub(sender, e) oKeysDown.Add(e.KeyCode)
+        ' A key press goes through the focused control's key processing, as the message loop hands it on.
+        Dim oKey As Message = Message.Create(moMain.tbrNav.Handle, &H100, New IntPtr(Keys.Down), IntPtr.Zero)
+        Assert.True(moMain.tbrNav.PreProcessMessage(oKey))
+        Assert.Equal(Keys.Down, Assert.Single(oKeysDown))
+        Assert.True(PumpUntil(Function() moMain.Browser.Focused))
     End Sub
 
     <Fact>
