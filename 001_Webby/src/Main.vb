@@ -1514,6 +1514,9 @@ Public NotInheritable Class Main
                     ' only control left for switching back.
                     .pnlFullScreen.Visible = mbFullScreen
                     If mbFullScreen Then
+                        ' The corner is placed from the client width: the form's size on leaving
+                        ' full screen need not be the window's.
+                        .pnlFullScreen.Location = New Point(.ClientSize.Width - .pnlFullScreen.Width, 0)
                         .FormBorderStyle = Windows.Forms.FormBorderStyle.None
                         .Menu = Nothing
                         .Controls.Remove(.tbrNav)

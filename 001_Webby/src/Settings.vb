@@ -96,12 +96,13 @@ Public Class Settings
     End Sub
 
     ''' <summary>
-    ''' About is shown modeless; its Closed event is what passes its redirect back here.
+    ''' About is shown modeless, owned by Settings so it stays in front of it; its Closed event is
+    ''' what passes its redirect back here.
     ''' </summary>
     Private WithEvents moAbout As About
     Private Sub lnkAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkAbout.Click
         moAbout = New About
-        moAbout.Show()
+        moAbout.Show(Me)
     End Sub
     Private Sub moAbout_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles moAbout.Closed
         'Redirect to about's redirect url

@@ -135,6 +135,11 @@ Public Class BrowsingTests
         Assert.NotNull(moMain.Menu)
         Assert.Contains(moMain.tbrNav, moMain.Controls.Cast(Of Control))
         Assert.False(moMain.pnlFullScreen.Visible)
+        ' Full screen again: the corner is still there to bring them back.
+        moMain.FullScreenMode = True
+        Application.DoEvents()
+        Assert.True(moMain.ClientRectangle.Contains(moMain.pnlFullScreen.Bounds), moMain.pnlFullScreen.Bounds.ToString & " outside " & moMain.ClientRectangle.ToString)
+        CallPrivate(moMain.pnlFullScreen, "OnClick", EventArgs.Empty)
     End Sub
 
     <Fact>
