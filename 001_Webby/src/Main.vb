@@ -1002,7 +1002,7 @@ Public NotInheritable Class Main
                     ' In Finally so the feed update runs even when the first page or the RSS view
                     ' throws. That exception still propagates.
                     If UserSettings.CurrentInstance().UpdateFeedsOnStartup = True Then
-                        RssSubscription.Instance().DoBackgroundUpdate()
+                        RssSubscription.Instance().DoUpdateAll()
                     End If
                 End Try
             End If

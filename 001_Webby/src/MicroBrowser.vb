@@ -175,9 +175,9 @@ Public NotInheritable Class MicroBrowser
             ElseIf processedUrl.IndexOf("q=") <> -1 Then
                 Dim pos As Integer = processedUrl.IndexOf("q=")
                 If pos <> -1 Then
-                    ' Takes everything after the first "q=". Unlike the base class, it does not
-                    ' unescape the result.
-                    Dim tempUrl As String = processedUrl.Substring(pos + 2)
+                    ' Takes everything after the first "q=", unescaped as the base class does
+                    ' with its own.
+                    Dim tempUrl As String = Uri.UnescapeDataString(processedUrl.Substring(pos + 2))
                     If (Not tempUrl.StartsWith("htt")) Then
                         tempUrl = "http://" & tempUrl
                     End If

@@ -345,16 +345,17 @@ Public Class RssSubscription
     Public Function DoAddUrl(ByVal url As String) As RssSubs.RssSubsItem
 
         Dim NewItem As RssSubs.RssSubsItem = Nothing
+        ' Closed on every path: an open response holds back the next requests to its server.
+        Dim ws As System.Net.WebResponse = Nothing
 
         Try
             Dim wr As System.Net.WebRequest = System.Net.WebRequest.Create(url)
-            Dim ws As System.Net.WebResponse = wr.GetResponse()
+            ws = wr.GetResponse()
             Dim str As Stream = ws.GetResponseStream
             Dim sr As New StreamReader(str)
             sr.ReadLine() 'must get past the xml header
 
             Dim xtr As New XmlTextReader(sr)
-            ws = Nothing
             wr = Nothing
             xtr.WhitespaceHandling = WhitespaceHandling.None
             Do While xtr.Read()
@@ -376,6 +377,8 @@ Public Class RssSubscription
             Loop
             xtr.Close()
         Catch ex As Exception
+        Finally
+            If ws IsNot Nothing Then ws.Close()
         End Try
 
         If NewItem Is Nothing Then

@@ -105,7 +105,7 @@ Public Class RssView
     Private Sub mnuSubsUpdateAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSubsUpdateAll.Click
         Dim tmb As New TimedMessageBox
         tmb.DoShow(Me, "Updating Feeds...", "Feed update is in progress.  You can do other things while this is happening.")
-        Me.moSubs.DoBackgroundUpdate()
+        Me.moSubs.DoUpdateAll()
     End Sub
 
     Private Sub moSubs_ItemUpdated(ByVal item As RssSubscription.RssSubs.RssSubsItem) Handles moSubs.ItemUpdated

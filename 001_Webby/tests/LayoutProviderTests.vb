@@ -12,7 +12,7 @@ Public Class LayoutProviderTests
     <Fact>
     Public Sub EveryProviderGivesBackTheAddressItRewrote()
         Dim sAsked As String = "http://example.test/news/index.html"
-        For Each sName As String In New String() {"Off", "Desktop", "Google", "Mobile Leap", "Web Warper"}
+        For Each sName As String In New String() {"Off", "Desktop", "Skweezer", "Google", "Mobile Leap", "Web Warper"}
             Dim oProvider = Provider(sName)
             ' The control reports the loaded address as a Uri, which OnNavigated turns to text.
             Dim sLoaded As String = New Uri(oProvider.CreateUrl(sAsked)).ToString

@@ -56,26 +56,19 @@ Public Class RssTests
     End Sub
 
     <Fact>
-    Public Sub UpdateWritesThePageAgainAndRemoveDropsTheFeed()
-        Dim oItem = RssSubscription.Instance().DoAddUrl(FeedUrl)
+    Public Sub UpdateAllWritesTheFeedPagesAgainAndRemoveDropsTheFeed()
+        Dim oServer As New UpdateServer.StaticServer(Path.GetDirectoryName(msFeed), 0)
+        oServer.Start()
+        Dim oItem = RssSubscription.Instance().DoAddUrl("http://127.0.0.1:" & oServer.Port & "/" & Path.GetFileName(msFeed))
         oItem.DoCreate()
-        ' RssReader leaves its response open until it is collected; the feed here is a file.
-        Dim sNewFeed As String = File.ReadAllText(msFeed).Replace("Second story", "Third story")
-        Assert.True(PumpUntil(Function()
-                                  GC.Collect()
-                                  GC.WaitForPendingFinalizers()
-                                  Try
-                                      File.WriteAllText(msFeed, sNewFeed)
-                                      Return True
-                                  Catch ex As IOException
-                                      Return False
-                                  End Try
-                              End Function))
-        Dim bUpdated As Boolean = False
-        AddHandler RssSubscription.Instance().ItemUpdated, Sub(i) bUpdated = True
-        oItem.DoRefresh()
-        Assert.True(PumpUntil(Function() bUpdated))
-        Assert.Contains("Third story", File.ReadAllText(oItem.GetLocalPath()))
+        Dim sPage As String = oItem.GetLocalPath()
+        File.WriteAllText(msFeed, File.ReadAllText(msFeed).Replace("Second story", "Third story"))
+        Dim oView As New RssView
+        oView.Show()
+        oView.mnuSubsUpdateAll.PerformClick()
+        Assert.True(PumpUntil(Function() File.Exists(sPage) AndAlso File.ReadAllText(sPage).Contains("Third story")))
+        oView.Close()
+        oServer.Stop()
         RssSubscription.Instance().Items.Remove(oItem)
         Assert.Empty(RssSubscription.Instance().Items)
     End Sub
