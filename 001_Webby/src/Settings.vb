@@ -96,19 +96,20 @@ Public Class Settings
     End Sub
 
     ''' <summary>
-    ''' About is shown modeless, owned by Settings so it stays in front of it; its Closed event is
-    ''' what passes its redirect back here.
+    ''' About is shown as a dialog of Settings, so it stays in front of it through its message
+    ''' boxes; its Closed event is what passes its redirect back here.
     ''' </summary>
     Private WithEvents moAbout As About
     Private Sub lnkAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkAbout.Click
         moAbout = New About
-        moAbout.Show(Me)
+        moAbout.ShowDialog(Me)
     End Sub
     Private Sub moAbout_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles moAbout.Closed
         'Redirect to about's redirect url
         If moAbout.UrlRedirect <> "" Then
             UrlRedirect = moAbout.UrlRedirect
-            Close()
+            ' Closed once About's dialog has ended: until then this form refuses to close.
+            BeginInvoke(New MethodInvoker(AddressOf Close))
         End If
         moAbout = Nothing
     End Sub
