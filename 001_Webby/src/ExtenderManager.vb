@@ -100,7 +100,13 @@ Public NotInheritable Class ExtenderManager
             End Try
 
             For Each lomodule As System.Reflection.Module In loAssem.GetModules()
-                Dim loMods As Type() = lomodule.GetTypes()
+                Dim loMods As Type()
+                Try
+                    loMods = lomodule.GetTypes()
+                Catch
+                    ' A type whose assembly cannot be found, such as a missing dependency.
+                    Return False
+                End Try
                 For Each oType As Type In loMods
                     If oType.IsClass Then
                         Dim loInts As Type() = oType.GetInterfaces()
@@ -380,6 +386,8 @@ Public NotInheritable Class ExtenderManager
         Me.moMommy = parentForm
         Dim lbRetry As Boolean = False
         Dim liOnCounter As Int32 = 0
+        ' Each extension is loaded, counted and connected once, in whichever pass reaches it.
+        Dim loDone As New List(Of ExtenderItem)
 
         Do
             lbRetry = False
@@ -390,7 +398,7 @@ Public NotInheritable Class ExtenderManager
             esl.Reverse()
 
             For Each ext As ExtenderItem In esl
-                If ext.Visible Then
+                If ext.Visible AndAlso Not loDone.Contains(ext) Then
                     ' A failed load removes the entry and restarts the pass over a fresh copy.
                     ' Removing from ExtenderItems while iterating esl is allowed because esl is a
                     ' separate list.
@@ -409,6 +417,7 @@ Public NotInheritable Class ExtenderManager
                         ext.ExtenderObject.Connect(Me.ExtenderWebbyWindow)
                     End If
                     liOnCounter += 1
+                    loDone.Add(ext)
                 End If
             Next
         Loop While lbRetry
@@ -465,7 +474,7 @@ Public NotInheritable Class ExtenderManager
         If Not Me.disposedValue Then
             If disposing Then
 
-                If ExtenderWebbyWindow Is Nothing Then ExtenderWebbyWindow = Nothing
+                If ExtenderWebbyWindow IsNot Nothing Then ExtenderWebbyWindow = Nothing
 
                 ' Each item is disposed separately, and its exceptions are swallowed so one
                 ' failure does not stop the rest.

@@ -68,6 +68,43 @@ Public Class ExtenderTests
         Assert.Equal(New String() {sKept}, oManager.ExtenderItems.Select(Function(i) i.Filename).ToArray)
     End Sub
 
+    ''' <summary>
+    ''' Writes a plug-in whose class derives from a class of another assembly, then deletes that one.
+    ''' </summary>
+    Private Sub WriteWithAMissingDependency(ByVal name As String)
+        Dim sGone As String = "Gone" & Guid.NewGuid.ToString("N")
+        Dim oGone = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName(sGone), Emit.AssemblyBuilderAccess.Save, msFolder)
+        Dim oBase = oGone.DefineDynamicModule(sGone, sGone & ".dll").DefineType("Base", TypeAttributes.Public)
+        oBase.CreateType()
+        oGone.Save(sGone & ".dll")
+        Dim oPlugIn = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName(Path.GetFileNameWithoutExtension(name)), Emit.AssemblyBuilderAccess.Save, msFolder)
+        oPlugIn.DefineDynamicModule(name, name).DefineType("Lonely", TypeAttributes.Public, oBase).CreateType()
+        oPlugIn.Save(name)
+        File.Delete(Path.Combine(msFolder, sGone & ".dll"))
+    End Sub
+
+    <Fact>
+    Public Sub ExtensionsThatCannotLoadAreDroppedAndTheOthersConnectOnce()
+        Dim sGood As String = Copy("GoodExtender.dll")
+        Dim sBroken As String = Path.Combine(msFolder, "BrokenExtender.dll")
+        File.WriteAllText(sBroken, "not an assembly")
+        WriteWithAMissingDependency("LonelyExtender.dll")
+        Dim oManager = ExtenderManager.DoRead(Stored(
+            "<itm ExtenderName=""Good"" Filename=""" & sGood & """ Seq=""2"" Visible=""Y"" />",
+            "<itm ExtenderName=""Broken"" Filename=""" & sBroken & """ Seq=""1"" Visible=""Y"" />"), msFolder)
+        Assert.Equal(New String() {sBroken, sGood}, oManager.ExtenderItems.Select(Function(i) i.Filename).ToArray)
+        Dim oMain As New Main
+        oMain.Show()
+        Try
+            ' The broken entry fails after the good one has loaded: the good one is not loaded again.
+            oManager.DoLoad(oMain, oMain, oMain.mnuView)
+            Assert.Equal(New String() {sGood}, oManager.ExtenderItems.Select(Function(i) i.Filename).ToArray)
+            Assert.Single(oMain.Controls.OfType(Of Panel).Where(Function(p) p.Controls.OfType(Of Button).Any(Function(b) b.Text = "Kept")))
+        Finally
+            oMain.DoCloseAllTabs()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ExampleAddsItsToolbarAndMenuItemAndNavigatesTheTab()
         UserSettings.CurrentInstance().FitToScreenMode = "Off"
