@@ -15,6 +15,7 @@ Public Class BlockedHosts
             ' Only the aliases value is read back, so the list holds just the host names. If the
             ' key is missing the list is left empty.
             Items.AddRange(CType(hostsKey.GetValue("aliases"), String()))
+            hostsKey.Close()
         End If
     End Sub
 

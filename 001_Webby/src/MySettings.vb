@@ -47,11 +47,14 @@ Public Class MySettings
     End Function
 
     Private Sub mSet(ByVal paramName As String, ByVal value As String)
-        If Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Sample Labs\Webby") Is Nothing Then
-            Do Until Not (Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Sample Labs\Webby") Is Nothing)
-
+        ' The per-user key is the one written, and an ordinary user may not create a machine-wide one.
+        Dim loKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Sample Labs\Webby")
+        If loKey Is Nothing Then
+            Do Until Not (loKey Is Nothing)
+                loKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Sample Labs\Webby")
             Loop
         End If
+        loKey.Close()
         ' Registry.SetValue creates the key if it is missing.
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Sample Labs\Webby", paramName, value)
     End Sub

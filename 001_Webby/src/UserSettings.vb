@@ -206,13 +206,15 @@ Public NotInheritable Class UserSettings
     Public Sub DoSet(ByVal paramName As String, ByVal value As String)
         Dim loKey As RegistryKey
 
-        loKey = Registry.LocalMachine.OpenSubKey("Software\Sample Vendor\Webby")
+        ' The values go to the per-user key, so that is the key made sure of; an ordinary user may
+        ' not create a machine-wide one.
+        loKey = Registry.CurrentUser.OpenSubKey("Software\Sample Vendor\Webby")
         If loKey Is Nothing Then
-            While Registry.LocalMachine.CreateSubKey("Software\Sample Vendor\Webby") Is Nothing
+            While loKey Is Nothing
+                loKey = Registry.CurrentUser.CreateSubKey("Software\Sample Vendor\Webby")
             End While
-        Else
-            loKey.Close()
         End If
+        loKey.Close()
 
         ' Registry.SetValue creates the key if it does not exist.
         Registry.SetValue("HKEY_CURRENT_USER\Software\Sample Vendor\Webby", paramName, value)

@@ -57,6 +57,23 @@ Public Class UserSettingsTests
     End Sub
 
     <Fact>
+    Public Sub SavingCreatesNoMachineWideKey()
+        ' An ordinary user may not create machine-wide keys; the settings, the extensions' among them,
+        ' are the user's own.
+        Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("Software\Sample Vendor", False)
+        Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("Software\An Original Idea", False)
+        Dim oSettings As New UserSettings
+        oSettings.DoSet("SearchUrl", "http://search.test/")
+        Dim oWindow As New WebbyExtend.WebbyWindow
+        oWindow.SaveSetting("Kept", "http://kept.test/")
+        Assert.Null(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Sample Vendor"))
+        Assert.Null(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\An Original Idea"))
+        Assert.Equal("http://search.test/", oSettings.DoGet("SearchUrl", ""))
+        Assert.Equal("http://kept.test/", oWindow.GetSetting("Kept"))
+        oSettings.DoReset()
+    End Sub
+
+    <Fact>
     Public Sub ResetGivesTheDefaultsAndOldModeCodesBecomeNames()
         Dim oSettings As New UserSettings
         oSettings.DoReset()

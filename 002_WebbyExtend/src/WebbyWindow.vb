@@ -90,14 +90,15 @@ Public Class WebbyWindow
     ''' The value is written under the current user's key, which SetValue creates if it is absent.
     ''' </summary>
     Public Sub SaveSetting(ByVal settingName As String, ByVal value As String)
-        Dim regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\An Original Idea\Webby")
+        ' The per-user key is the one written, and an ordinary user may not create a machine-wide one.
+        Dim regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\An Original Idea\Webby")
         If regKey Is Nothing Then
-            While Registry.LocalMachine.CreateSubKey("Software\An Original Idea\Webby\Extensions") Is Nothing
+            While regKey Is Nothing
                 ' until it can be created
+                regKey = Registry.CurrentUser.CreateSubKey("Software\An Original Idea\Webby\Extensions")
             End While
-        Else
-            regKey.Close()
         End If
+        regKey.Close()
 
         Registry.SetValue("HKEY_CURRENT_USER\Software\An Original Idea\Webby\Extensions", settingName, value)
     End Sub
