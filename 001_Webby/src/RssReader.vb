@@ -16,6 +16,8 @@ Public Class RssReader
 
         sbHead.Append("<HTML>" + vbCrLf)
         sbHead.Append("<HEAD>" + vbCrLf)
+        ' Closed on every path: an open response holds back the next requests to its server.
+        Dim ws As WebResponse = Nothing
 
         Try
 
@@ -25,12 +27,13 @@ Public Class RssReader
             If bIsAuth Then
                 wr.Credentials = New NetworkCredential(username, password)
             End If
-            Dim ws As WebResponse = wr.GetResponse()
+            ws = wr.GetResponse()
             Dim s As Stream = ws.GetResponseStream
             Dim sr As New StreamReader(s)
-            sr.ReadLine()
+            ' A line ahead of the document, such as a blank one, is read past; the XML declaration
+            ' and the document itself are the reader's.
+            If sr.Peek() <> AscW("<"c) Then sr.ReadLine()
             Dim xtr As New XmlTextReader(sr)
-            ws = Nothing
             wr = Nothing
             Dim nAnchorCounter As Integer = 0
             Dim state As MicroBrowser.BrowserProvider = MicroBrowser.CurrentInstance()(UserSettings.CurrentInstance.FitToScreenMode)
@@ -45,13 +48,23 @@ Public Class RssReader
                         Dim sGen As String = xtr.ReadElementString("generator")
                     Catch
                     End Try
-                    Dim sTitle As String = xtr.ReadElementString("title")
-                    Dim sLink As String = xtr.ReadElementString("link")
+                    Dim sTitle As String = ""
+                    Dim sLink As String = ""
+                    Dim sDescr As String = ""
+                    ' The channel's own elements come in any order, among others such as language,
+                    ' up to its first item.
+                    Do While xtr.NodeType = XmlNodeType.Element AndAlso xtr.Name.ToLower <> "item"
+                        Select Case xtr.Name
+                            Case "title" : sTitle = xtr.ReadElementString()
+                            Case "link" : sLink = xtr.ReadElementString()
+                            Case "description" : sDescr = xtr.ReadElementString()
+                            Case Else : xtr.Skip()
+                        End Select
+                    Loop
                     'if we're not authed against the primary site, route through the proxy
                     If Not bIsAuth Then
                         sLink = state.CreateUrl(sLink)
                     End If
-                    Dim sDescr As String = xtr.ReadElementString("description")
 
                     sbHead.Append("<TITLE>")
                     sbHead.Append(mEncode(sTitle))
@@ -62,7 +75,7 @@ Public Class RssReader
                     sbContent.Append(""">")
                     sbContent.Append(mEncode(sTitle))
                     sbContent.Append("</A></H1><P><subscript>")
-                    sbContent.Append(sDescr)
+                    sbContent.Append(mEncode(sDescr))
                     sbContent.Append("</subscript></B>")
                     sbContent.Append("<HR>")
                 End If
@@ -79,7 +92,7 @@ Public Class RssReader
 
                         sTitle = Nd("title").InnerText
                         sLink = Nd("link").InnerText
-                        sLink = state.CreateUrl(sLink)
+                        If Not bIsAuth Then sLink = state.CreateUrl(sLink)
                         sDescr = Nd("description").InnerText
                         Try
                             sPubDt = Nd("pubDate").InnerText
@@ -90,7 +103,7 @@ Public Class RssReader
                     End Try
                     sbAnchors.Append("<LI><A name=""T" + nAnchorCounter.ToString + """></A><A href=""#" + nAnchorCounter.ToString + """>" + mEncode(sTitle) + "</A>  <A href=""" + mEncode(sLink) + """></A>   <subscript>" + mEncode(sPubDt) + "</subscript></LI>" + vbCrLf)
                     sbResults.Append("<P><A name=""" + nAnchorCounter.ToString + """></A><A href=""" + mEncode(sLink) + """><B>" + mEncode(sTitle) + "</B></A></P>" + vbCrLf)
-                    sbResults.Append("<P>" + sDescr + "<P>" + vbCrLf)
+                    sbResults.Append("<P>" + mEncode(sDescr) + "<P>" + vbCrLf)
                     sbResults.Append("<DIV><SUBSCRIPT><A href=""#T" + nAnchorCounter.ToString + """>^Top^</A></SUBSCRIPT></DIV>")
                     nAnchorCounter += 1
 
@@ -111,6 +124,8 @@ Public Class RssReader
             sbHead.Append("</BODY></HTML>" + vbCrLf)
             Output = sbHead.ToString
             Return True
+        Finally
+            If ws IsNot Nothing Then ws.Close()
         End Try
 
         sbHead.Append("</HEAD>" + vbCrLf)

@@ -37,10 +37,10 @@ Public Class RssSubscription
                     Return msTitle
                 End Get
                 Set(ByVal Value As String)
-                    'if we're changing the description from what it was defined as earlier in the xml file, we'll update the feed display
+                    'if we're changing the title from what it was defined as earlier in the xml file, we'll update the feed display
                     ' otherwise, don't because we'll churn through each for no benefit... its only an initialisation
                     If msTitle <> "" Then
-                        If msDescr <> Value Then
+                        If msTitle <> Value Then
                             msTitle = Value
                             RssSubscription.Instance.OnItemUpdated(Me)
                         Else
@@ -155,10 +155,13 @@ Public Class RssSubscription
             Public Sub DoCreate()
                 'sometimes we get multiple calls
                 Static nIsDoingCreate As Boolean = False
-                If nIsDoingCreate Then Exit Sub
+                ' Background creates of this item may run at once: one of them does the work.
+                SyncLock Me
+                    If nIsDoingCreate Then Exit Sub
+                    nIsDoingCreate = True
+                End SyncLock
 
                 Try
-                    nIsDoingCreate = True
 
                     Dim strTarg As String = mGetFilename()
                     If File.Exists(strTarg) Then Exit Sub
@@ -187,6 +190,8 @@ Public Class RssSubscription
                         Loop Until nRetries > 10
                         If nRetries <= 10 Then
                             RssSubscription.Instance.OnItemUpdated(Me)
+                        Else
+                            File.Delete(sTemp)
                         End If
                     End If
                 Finally
@@ -321,8 +326,11 @@ Public Class RssSubscription
         If File.Exists(strFilename) Then
             Try
                 Dim sr As New StreamReader(strFilename)
-                moItems = CType(moSer.Deserialize(sr), RssSubs)
-                sr.Close()
+                Try
+                    moItems = CType(moSer.Deserialize(sr), RssSubs)
+                Finally
+                    sr.Close()
+                End Try
 
             Catch ex As Exception
                 Aer.ReportEx("Failed to read subscriptions", ex)
@@ -353,7 +361,9 @@ Public Class RssSubscription
             ws = wr.GetResponse()
             Dim str As Stream = ws.GetResponseStream
             Dim sr As New StreamReader(str)
-            sr.ReadLine() 'must get past the xml header
+            ' A line ahead of the document, such as a blank one, is read past; the XML declaration
+            ' and the document itself are the reader's.
+            If sr.Peek() <> AscW("<"c) Then sr.ReadLine()
 
             Dim xtr As New XmlTextReader(sr)
             wr = Nothing

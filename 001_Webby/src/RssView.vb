@@ -71,6 +71,8 @@ Public Class RssView
         Try
             ' Saving on Closed covers every exit path, including opening a feed.
             Me.moSubs.DoSave()
+            ' The shared subscriptions no longer hold this form through its handler.
+            Me.moSubs = Nothing
         Catch ex As Exception
             Aer.ReportEx(ex)
         End Try

@@ -56,6 +56,49 @@ Public Class RssTests
     End Sub
 
     <Fact>
+    Public Sub FeedOnOneLineWithoutDeclarationIsReadWhole()
+        File.WriteAllText(msFeed, "<rss version=""2.0""><channel><title>Local News</title><link>http://news.test/</link><description>Made here</description>" &
+            "<item><title>First story</title><link>http://news.test/1</link><description>One</description></item></channel></rss>")
+        Dim oReader As New RssReader
+        oReader.DoGetHtml(FeedUrl, "", "")
+        Assert.Contains("<TITLE>Local News</TITLE>", oReader.Output)
+        Assert.Contains("First story", oReader.Output)
+        ' The parser classes kept beside it read it as well.
+        Assert.Equal("First story", RssFeed.FromUri(File.OpenRead(msFeed)).MainChannel.Items.Single().Title)
+    End Sub
+
+    <Fact>
+    Public Sub ChannelElementsComeInAnyOrderAndMarkupInDescriptionsIsShownAsText()
+        File.WriteAllText(msFeed, "<?xml version=""1.0""?>" & vbLf & "<rss version=""2.0""><channel><language>en</language><description>&lt;b&gt;Made&lt;/b&gt; here</description>" &
+            "<link>http://news.test/</link><title>Local News</title><item><title>First story</title><link>http://news.test/1</link>" &
+            "<description>&lt;script&gt;alert(1)&lt;/script&gt;One</description></item></channel></rss>")
+        Dim oReader As New RssReader
+        oReader.DoGetHtml(FeedUrl, "", "")
+        Assert.Contains("<TITLE>Local News</TITLE>", oReader.Output)
+        Assert.Contains("<A href=""http://news.test/"">", oReader.Output)
+        Assert.Contains("&lt;b&gt;Made&lt;/b&gt; here", oReader.Output)
+        Assert.Contains("&lt;script&gt;alert(1)&lt;/script&gt;One", oReader.Output)
+        Assert.DoesNotContain("<script>", oReader.Output)
+    End Sub
+
+    <Fact>
+    Public Sub EachFeedReadGivesItsConnectionBack()
+        Dim oServer As New UpdateServer.StaticServer(Path.GetDirectoryName(msFeed), 0)
+        oServer.Start()
+        Try
+            ' The connections to one server are few: one left open holds back the next reads.
+            For i As Integer = 1 To 4
+                Dim oReader As New RssReader
+                Dim oRead = Threading.Tasks.Task.Run(Sub() oReader.DoGetHtml("http://127.0.0.1:" & oServer.Port & "/" & Path.GetFileName(msFeed), "", ""))
+                Assert.True(oRead.Wait(20000), "read " & i & " is held back")
+                Assert.Contains("Second story", oReader.Output)
+            Next
+        Finally
+            oServer.Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UpdateAllWritesTheFeedPagesAgainAndRemoveDropsTheFeed()
         Dim oServer As New UpdateServer.StaticServer(Path.GetDirectoryName(msFeed), 0)
         oServer.Start()
