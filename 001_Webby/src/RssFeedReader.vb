@@ -101,38 +101,49 @@ Public Class RssFeed
         Dim buffer(0) As Byte
         Dim read As Integer
         Dim s As String = ""
-        ' Reads one byte at a time until "?>", a CRLF or the end of the stream. These bytes are
-        ' consumed, and the loader sees only the rest.
+        Dim peeked As New System.IO.MemoryStream
+        ' Reads one byte at a time until "?>", a CRLF or the end of the stream. An XML declaration
+        ' read so is consumed; anything else goes back in front of the rest for the loader.
         read = stream.Read(buffer, 0, 1)
 
         While (read <> 0)
             s &= Chr(buffer(0))
+            peeked.WriteByte(buffer(0))
             If s.EndsWith("?>") Then Exit While
             If s.EndsWith(vbCrLf) Then Exit While
             read = stream.Read(buffer, 0, 1)
         End While
+        If Not s.StartsWith("<?xml") Then
+            stream.CopyTo(peeked)
+            stream.Close()
+            peeked.Position = 0
+            stream = peeked
+        End If
 
 
         Dim rssXml As New XmlDocument()
         rssXml.XmlResolver = Nothing
 
-        ' The match is case-sensitive, so "iso-8859-1" takes the other branch.
-        If s.IndexOf("ISO-8859-1") <> -1 Then
-            'Hrms!!!
-            'The document was using some weird encoding with a non-
-            'ASCII character set.  The code to load the Xml will cause 
-            'an exception so we had to do it this way.
-            Dim context As New XmlParserContext(Nothing, Nothing, _
-                "", Xml.XmlSpace.Default, Text.Encoding.UTF7)
-            Dim ofreader As New XmlTextReader(stream, Xml.XmlNodeType.Document, context)
-            ofreader.XmlResolver = Nothing
+        Try
+            ' The match is case-sensitive, so "iso-8859-1" takes the other branch.
+            If s.IndexOf("ISO-8859-1") <> -1 Then
+                'Hrms!!!
+                'The document was using some weird encoding with a non-
+                'ASCII character set.  The code to load the Xml will cause 
+                'an exception so we had to do it this way.
+                Dim context As New XmlParserContext(Nothing, Nothing, _
+                    "", Xml.XmlSpace.Default, Text.Encoding.GetEncoding("ISO-8859-1"))
+                Dim ofreader As New XmlTextReader(stream, Xml.XmlNodeType.Document, context)
+                ofreader.XmlResolver = Nothing
 
-            rssXml.Load(ofreader)
-        Else
-            rssXml.Load(stream)
-        End If
-        ' Reached only when loading succeeds. If Load throws, the stream stays open.
-        stream.Close()
+                rssXml.Load(ofreader)
+            Else
+                rssXml.Load(stream)
+            End If
+        Finally
+            ' The stream is closed whether or not Load succeeds.
+            stream.Close()
+        End Try
         Return New RssFeed(rssXml)
     End Function
 

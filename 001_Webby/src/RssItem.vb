@@ -58,7 +58,7 @@ Public Class RssItem
             If Not dateNode Is Nothing Then
                 m_Date = dateNode.InnerText
             Else
-                dateNode = itemNode.SelectSingleNode("dc:date")
+                dateNode = itemNode("date", "http://purl.org/dc/elements/1.1/")
                 If Not dateNode Is Nothing Then
                     m_Date = dateNode.InnerText
                 End If
