@@ -96,8 +96,11 @@ Public Class AutomaticUpdate
             Return
         End If
         Dim f As FileStream = File.Create(filename)
-        f.Write(b, 0, b.Length)
-        f.Close()
+        Try
+            f.Write(b, 0, b.Length)
+        Finally
+            f.Close()
+        End Try
         f = Nothing
     End Sub
 End Class

@@ -51,9 +51,9 @@ Public NotInheritable Class BrowserServices
         Try
             Dim req As Net.WebRequest = Net.WebRequest.Create(url)
             Using response As Net.WebResponse = req.GetResponse()
-                contentType = req.ContentType
+                contentType = response.ContentType
                 ' Example: "text/html" becomes "html", and "application/pdf" becomes "pdf".
-                If (contentType.IndexOf("/") <> 0) Then
+                If (contentType.IndexOf("/") <> -1) Then
                     Dim cTypeArray() As String = contentType.Split("/")
                     contentType = cTypeArray(1)
                 End If
@@ -118,13 +118,17 @@ Public NotInheritable Class BrowserServices
         Try
             Dim req As System.Net.WebRequest = System.Net.WebRequest.Create(url)
             Dim res As System.Net.WebResponse = req.GetResponse()
-            'Download whatever is there.
-            Dim objReader As System.IO.StreamReader
-            objReader = New System.IO.StreamReader(res.GetResponseStream())
-            ResponseString = objReader.ReadToEnd()
-            objReader.Close()
-            objReader = Nothing
-            res.Close()
+            Try
+                'Download whatever is there.
+                Dim objReader As System.IO.StreamReader
+                objReader = New System.IO.StreamReader(res.GetResponseStream())
+                ResponseString = objReader.ReadToEnd()
+                objReader.Close()
+                objReader = Nothing
+            Finally
+                ' Closed whether or not the reading succeeds, so the connection is given back.
+                res.Close()
+            End Try
             res = Nothing
             req = Nothing
         Catch ex As System.Exception
@@ -196,14 +200,18 @@ Public NotInheritable Class BrowserServices
     End Function
 
     Private Shared Sub mSaveToFile(ByVal url As String, ByVal filename As String)
-        ' A failed download gives Nothing, and in that case no file is created.
+        ' A failed download gives Nothing: no file is created, and the caller is not told that
+        ' one was written.
         Dim bytearray() As Byte = DoGetFileBytes(url)
         'now do the writing
-        If (bytearray Is Nothing) Then Exit Sub
+        If (bytearray Is Nothing) Then Throw New Net.WebException("Nothing was downloaded from " & url)
         Dim oFileStream As System.IO.FileStream
         oFileStream = System.IO.File.Create(filename)
-        oFileStream.Write(bytearray, 0, bytearray.Length)
-        oFileStream.Close()
+        Try
+            oFileStream.Write(bytearray, 0, bytearray.Length)
+        Finally
+            oFileStream.Close()
+        End Try
         oFileStream = Nothing
     End Sub
 

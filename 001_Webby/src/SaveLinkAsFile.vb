@@ -71,8 +71,11 @@ Public Class SaveLinkAsFile
         ' Overwrites a file already at that path.
         loWriter = System.IO.File.Create(filename)
 
-        loWriter.Write(loGetRequest, 0, loGetRequest.Length)
-        loWriter.Close()
+        Try
+            loWriter.Write(loGetRequest, 0, loGetRequest.Length)
+        Finally
+            loWriter.Close()
+        End Try
         loWriter = Nothing
     End Sub
 
@@ -126,7 +129,8 @@ Public Class SaveLinkAsFile
             Dim loUri As New Uri(Me.UrlOfPage)
             Dim lsBase As String = loUri.GetLeftPart(System.UriPartial.Authority)
             If Not someLink.StartsWith("/") Then
-                lsBase &= "/"
+                ' Relative to the page's own folder.
+                Return New Uri(loUri, someLink).AbsoluteUri
             End If
             Return lsBase & someLink
         End If

@@ -199,7 +199,21 @@ Public Class BrowsingTests
         WaitFor(Page("a.html"))
         ' What the save writes: the link's own bytes, under its type as the extension.
         Assert.Equal(File.ReadAllBytes(Path.Combine(msFolder, "b.html")), BrowserServices.DoGetFileBytes(Page("b.html")))
-        Assert.Equal("html", BrowserServices.DoGetFileExtension(Page("b.html")))
+        Dim oPort As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        oPort.Start()
+        Dim sLink As String = "http://127.0.0.1:" & CType(oPort.LocalEndpoint, IPEndPoint).Port & "/report"
+        oPort.Stop()
+        Using oServer As New HttpListener
+            oServer.Prefixes.Add(sLink & "/")
+            oServer.Start()
+            Threading.Tasks.Task.Run(
+                Sub()
+                    Dim oAsked As HttpListenerContext = oServer.GetContext()
+                    oAsked.Response.ContentType = "application/pdf"
+                    oAsked.Response.Close()
+                End Sub)
+            Assert.Equal("pdf", BrowserServices.DoGetFileExtension(sLink))
+        End Using
     End Sub
 
     <Fact>
