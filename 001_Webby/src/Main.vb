@@ -85,8 +85,8 @@ Public NotInheritable Class Main
 
         ''' <summary>
         ''' Read from the shortcut file on each call: the first line starting with "URL=", in any
-        ''' case, supplies the address. A missing file or no such line returns "", and a read error
-        ''' is reported.
+        ''' case, supplies the address, the rest of the line after its first "=". A missing file or
+        ''' no such line returns "", and a read error is reported.
         ''' </summary>
         Public ReadOnly Property Url() As String
             Get
@@ -98,7 +98,7 @@ Public NotInheritable Class Main
                     sLine = oInFile.ReadLine()
                     While sLine IsNot Nothing
                         If sLine.ToUpper.StartsWith("URL=") Then
-                            sItem = sLine.Split("="c)
+                            sItem = sLine.Split(New Char() {"="c}, 2)
                             sUrl = sItem(1)
                             Exit While
                         End If
@@ -169,6 +169,8 @@ Public NotInheritable Class Main
             ' Stopping also cancels any pending "choose a link" request, so the next link followed
             ' is treated as normal navigation.
             mbOpenNextUrlAsTab = False
+            ' A back or forward move that is stopped never arrives, so the next page is recorded.
+            mbHistoryNavInProgress = False
         Catch ex As Exception
             Aer.ReportEx(ex)
         End Try
@@ -361,9 +363,10 @@ Public NotInheritable Class Main
             If tabName <> "" Then
                 oNewWin.Text = tabName
             End If
-            oNewWin.FullScreenMode = Me.FullScreenMode
             oNewWin.CurrentUrl = url
             oNewWin.Show()
+            ' Once shown, the tab is in BrowserForms and has its toolbar, so it can take on full screen.
+            oNewWin.FullScreenMode = Me.FullScreenMode
         Catch ex As Exception
             Aer.ReportEx(ex)
         End Try
@@ -770,7 +773,7 @@ Public NotInheritable Class Main
             If aDirectories IsNot Nothing Then
                 For Each sDir As String In aDirectories
                     dirItem = New mFavItem
-                    dirItem.Text = IO.Path.GetFileNameWithoutExtension(sDir)
+                    dirItem.Text = IO.Path.GetFileName(sDir)
                     menuToPopulate.MenuItems.Add(dirItem)
                     mPopulateFavouritesMenu(dirItem, sDir)
                 Next
@@ -848,23 +851,24 @@ Public NotInheritable Class Main
 
     Public Sub DoShowSettings(ByVal defaultTab As Integer, ByVal newGesture As String)
         Try
-            Dim frmSettings As New Settings
-            frmSettings.CurrentUrl = CurrentUrl
-            frmSettings.NewGesture = newGesture
-            ' defaultTab selects the settings page; 1 is the one used for gestures.
-            frmSettings.TabControl1.SelectedIndex = defaultTab
-            frmSettings.ShowDialog()
-            ' A shutdown request closes every tab and skips the redirect and the gesture
-            ' repositioning.
-            If frmSettings.ShutdownRequired Then
-                DoCloseAllTabs()
-                Exit Sub
-            End If
-            If frmSettings.UrlRedirect <> "" Then
-                CurrentUrl = frmSettings.UrlRedirect
-                frmSettings.UrlRedirect = ""
-            End If
-            mPositionGestureApplet()
+            Using frmSettings As New Settings
+                frmSettings.CurrentUrl = CurrentUrl
+                frmSettings.NewGesture = newGesture
+                ' defaultTab selects the settings page; 1 is the one used for gestures.
+                frmSettings.TabControl1.SelectedIndex = defaultTab
+                frmSettings.ShowDialog()
+                ' A shutdown request closes every tab and skips the redirect and the gesture
+                ' repositioning.
+                If frmSettings.ShutdownRequired Then
+                    DoCloseAllTabs()
+                    Exit Sub
+                End If
+                If frmSettings.UrlRedirect <> "" Then
+                    CurrentUrl = frmSettings.UrlRedirect
+                    frmSettings.UrlRedirect = ""
+                End If
+                mPositionGestureApplet()
+            End Using
         Catch ex As Exception
             Aer.ReportEx(ex)
         End Try
@@ -1501,8 +1505,8 @@ Public NotInheritable Class Main
         End Get
         Set(ByVal Value As Boolean)
             ' Full-screen state is shared by all tabs, so one change restyles every form in
-            ' BrowserForms. Setting the current value does nothing.
-            If Value = mbFullScreen Then Exit Property
+            ' BrowserForms. Setting the value this form already shows does nothing.
+            If Value = mbFullScreen AndAlso (Me.Menu Is Nothing) = Value Then Exit Property
             mbFullScreen = Value
             ' go through all the forms
             For Each oForm As Main In BrowserForms

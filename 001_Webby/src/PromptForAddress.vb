@@ -19,7 +19,8 @@ Public Class PromptForAddress
     End Sub
     Private Sub mnuOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOK.Click
         Dim prUrl As String = moUrl.Text
-        If Not prUrl.StartsWith("http://") AndAlso _
+        If Not prUrl.StartsWith("http://", StringComparison.OrdinalIgnoreCase) AndAlso _
+            Not prUrl.StartsWith("https://", StringComparison.OrdinalIgnoreCase) AndAlso _
             Not prUrl.StartsWith("\") Then
             prUrl = "http://" + prUrl
         End If

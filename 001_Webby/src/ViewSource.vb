@@ -11,6 +11,12 @@ Public Class ViewSource
 
     Private Sub ViewSource_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         txtSource.ScrollBars = ScrollBars.Both
+    End Sub
+
+    ''' <summary>
+    ''' The menu, with Close and Copy, is released with the form rather than as it loads.
+    ''' </summary>
+    Private Sub ViewSource_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         MainMenu1.Dispose()
     End Sub
 

@@ -139,7 +139,13 @@ Public Class BrowsingTests
         moMain.FullScreenMode = True
         Application.DoEvents()
         Assert.True(moMain.ClientRectangle.Contains(moMain.pnlFullScreen.Bounds), moMain.pnlFullScreen.Bounds.ToString & " outside " & moMain.ClientRectangle.ToString)
+        ' A tab opened in full screen takes it on too.
+        moMain.DoCreateNewTab("")
+        Dim oTab As Main = Main.BrowserForms.Last
+        Assert.Null(oTab.Menu)
+        Assert.DoesNotContain(oTab.tbrNav, oTab.Controls.Cast(Of Control))
         CallPrivate(moMain.pnlFullScreen, "OnClick", EventArgs.Empty)
+        Assert.NotNull(oTab.Menu)
     End Sub
 
     <Fact>
@@ -149,6 +155,7 @@ Public Class BrowsingTests
         Assert.Equal(Page("a.html"), Clipboard.GetText())
         moMain.mnuViewSource.PerformClick()
         Dim oSource As ViewSource = Application.OpenForms.OfType(Of ViewSource).Single()
+        Assert.Equal(New String() {"Close", "Copy"}, oSource.Menu.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray)
         Assert.Contains("Alpha <a href=""b.html"">", oSource.txtSource.Text)
         oSource.mnuCopy.PerformClick()
         Assert.Contains("Alpha <a href=""b.html"">", Clipboard.GetText())
@@ -235,6 +242,14 @@ Public Class BrowsingTests
                 oPrompt.mnuCancel.PerformClick()
             End Sub)
         moMain.mnuGoAddress.PerformClick()
+        ' A secure address, in any case, keeps its own scheme.
+        WhenShown(Of PromptForAddress)(
+            Sub(oPrompt)
+                oPrompt.cboUrl.Text = "HTTPS://127.0.0.1:1/secure"
+                oPrompt.mnuOK.PerformClick()
+            End Sub)
+        moMain.mnuGoAddress.PerformClick()
+        Assert.True(PumpUntil(Function() moMain.CurrentUrl = "https://127.0.0.1:1/secure"), moMain.CurrentUrl)
     End Sub
 
     <Fact>

@@ -15,7 +15,7 @@ Public Class FavoritesTests
         msFolder = Path.Combine(Favorites.FavouritesFolder, msFolderName)
         Directory.CreateDirectory(Path.Combine(msFolder, "News"))
         Directory.CreateDirectory(Path.Combine(msFolder, "Empty"))
-        File.WriteAllText(Path.Combine(msFolder, "News", "Bee.url"), "[InternetShortcut]" & vbCrLf & "url=http://bee.test/" & vbCrLf)
+        File.WriteAllText(Path.Combine(msFolder, "News", "Bee.url"), "[InternetShortcut]" & vbCrLf & "url=http://bee.test/?hive=3&honey=yes" & vbCrLf)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -48,7 +48,7 @@ Public Class FavoritesTests
         Assert.Equal("(Empty)", oEmpty.Text)
         Assert.False(oEmpty.Enabled)
         Dim oBee As Object = Item(Item(oFolder, "News"), "Bee")
-        Assert.Equal("http://bee.test/", oBee.Url)
+        Assert.Equal("http://bee.test/?hive=3&honey=yes", oBee.Url)
         ' Opening the menu again rebuilds it rather than adding the items twice.
         Assert.Equal(2, OurFolderInTheMenu().MenuItems.Count)
     End Sub
