@@ -83,6 +83,9 @@ Public Class Aer
             Dim xmlDoc As XmlDocument = mCreateErrorReport(message, exception)
             xmlDoc.Save(msDumpFilename)
         Catch ex As Exception
+            ' No report was written, so the user is not sent to the file.
+            MsgBox("An unexpected problem happened.  The process will now attempt to recover from the error so you can work normally.")
+            Return
         End Try
         MsgBox("An unexpected problem happened.  The text of the problem has been written to the file " & msDumpFilename & " could you please send this file to support@mobilebrowser.example.  The process will now attempt to recover from the error so you can work normally.")
     End Sub

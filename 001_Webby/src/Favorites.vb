@@ -22,14 +22,14 @@ Public Class Favorites
         sFilename = IO.Path.Combine(sFolder, name) & ".url"
         Try
             ' The subfolder is not created here. If it is missing, CreateText throws and the
-            ' shortcut is silently not written.
+            ' caller is told that the shortcut was not written.
             Dim tWrite As System.IO.StreamWriter = System.IO.File.CreateText(sFilename)
             tWrite.WriteLine("[InternetShortcut]")
             tWrite.WriteLine("URL=" & url)
             tWrite.Close()
             tWrite = Nothing
         Catch ex As Exception
-            'do nothing - error saving URL.url
+            Throw
         End Try
 
     End Sub

@@ -13,7 +13,7 @@ Public NotInheritable Class MicroBrowser
     Inherits Dictionary(Of String, MicroBrowser.BrowserProvider)
 
     Private Shared moInstance As MicroBrowser
-    Public BrowserProviderFilename As String = Path.Combine(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase, "provs.cfg")
+    Public BrowserProviderFilename As String = Path.Combine(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.ManifestModule.FullyQualifiedName), "provs.cfg")
 
 
     ''' <summary>

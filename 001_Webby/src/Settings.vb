@@ -71,6 +71,8 @@ Public Class Settings
                     ' form has closed.
                     ShutdownRequired = True
                     Close()
+                    ' Nothing more is asked while the program shuts down for the update.
+                    Exit Sub
                 End If
 
                 mrUpdatedProgrammePrompt = MsgBox("Would you like to see what's new?", MsgBoxStyle.YesNo)

@@ -20,6 +20,7 @@ Public Class TimedMessageBoxFrame
     End Sub 'New
 
     Public Sub DoShow()
+        Result = DialogResult.Cancel
         Me.Visible = True
         Me.BringToFront()
         ' Interval is read only here, so set it before DoShow, and a Windows Forms timer rejects
