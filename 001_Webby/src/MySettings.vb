@@ -54,8 +54,9 @@ Public Class MySettings
                 loKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Sample Labs\Webby")
             Loop
         End If
-        loKey.Close()
         ' Registry.SetValue creates the key if it is missing.
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Sample Labs\Webby", paramName, value)
+        ' Closed once the value is written, so it is kept at once.
+        loKey.Close()
     End Sub
 End Class

@@ -214,10 +214,11 @@ Public NotInheritable Class UserSettings
                 loKey = Registry.CurrentUser.CreateSubKey("Software\Sample Vendor\Webby")
             End While
         End If
-        loKey.Close()
 
         ' Registry.SetValue creates the key if it does not exist.
         Registry.SetValue("HKEY_CURRENT_USER\Software\Sample Vendor\Webby", paramName, value)
+        ' Closed once the value is written, so it is kept at once.
+        loKey.Close()
     End Sub
 
 #End Region
