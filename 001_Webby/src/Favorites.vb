@@ -20,17 +20,13 @@ Public Class Favorites
         ' The name becomes part of the file name, so it must be a valid file name. An existing
         ' shortcut with that name is overwritten.
         sFilename = IO.Path.Combine(sFolder, name) & ".url"
-        Try
-            ' The subfolder is not created here. If it is missing, CreateText throws and the
-            ' caller is told that the shortcut was not written.
-            Dim tWrite As System.IO.StreamWriter = System.IO.File.CreateText(sFilename)
-            tWrite.WriteLine("[InternetShortcut]")
-            tWrite.WriteLine("URL=" & url)
-            tWrite.Close()
-            tWrite = Nothing
-        Catch ex As Exception
-            Throw
-        End Try
+        ' The subfolder is not created here. If it is missing, CreateText throws and the caller is
+        ' told that the shortcut was not written.
+        Dim tWrite As System.IO.StreamWriter = System.IO.File.CreateText(sFilename)
+        tWrite.WriteLine("[InternetShortcut]")
+        tWrite.WriteLine("URL=" & url)
+        tWrite.Close()
+        tWrite = Nothing
 
     End Sub
 

@@ -49,11 +49,9 @@ Public Class MySettings
     Private Sub mSet(ByVal paramName As String, ByVal value As String)
         ' The per-user key is the one written, and an ordinary user may not create a machine-wide one.
         Dim loKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Sample Labs\Webby")
-        If loKey Is Nothing Then
-            Do Until Not (loKey Is Nothing)
-                loKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Sample Labs\Webby")
-            Loop
-        End If
+        Do While loKey Is Nothing
+            loKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Sample Labs\Webby")
+        Loop
         ' Registry.SetValue creates the key if it is missing.
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Sample Labs\Webby", paramName, value)
         ' Closed once the value is written, so it is kept at once.

@@ -43,16 +43,11 @@ Public Class RssReader
                 If xtr.NodeType = XmlNodeType.Element And xtr.Name.ToLower = "channel" Then
                     xtr.Read()
 
-
-                    Try
-                        Dim sGen As String = xtr.ReadElementString("generator")
-                    Catch
-                    End Try
                     Dim sTitle As String = ""
                     Dim sLink As String = ""
                     Dim sDescr As String = ""
-                    ' The channel's own elements come in any order, among others such as language,
-                    ' up to its first item.
+                    ' The channel's own elements come in any order, among others such as language
+                    ' or generator, which are skipped, up to its first item.
                     Do While xtr.NodeType = XmlNodeType.Element AndAlso xtr.Name.ToLower <> "item"
                         Select Case xtr.Name
                             Case "title" : sTitle = xtr.ReadElementString()

@@ -209,11 +209,9 @@ Public NotInheritable Class UserSettings
         ' The values go to the per-user key, so that is the key made sure of; an ordinary user may
         ' not create a machine-wide one.
         loKey = Registry.CurrentUser.OpenSubKey("Software\Sample Vendor\Webby")
-        If loKey Is Nothing Then
-            While loKey Is Nothing
-                loKey = Registry.CurrentUser.CreateSubKey("Software\Sample Vendor\Webby")
-            End While
-        End If
+        While loKey Is Nothing
+            loKey = Registry.CurrentUser.CreateSubKey("Software\Sample Vendor\Webby")
+        End While
 
         ' Registry.SetValue creates the key if it does not exist.
         Registry.SetValue("HKEY_CURRENT_USER\Software\Sample Vendor\Webby", paramName, value)

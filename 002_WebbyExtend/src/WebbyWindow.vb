@@ -92,12 +92,10 @@ Public Class WebbyWindow
     Public Sub SaveSetting(ByVal settingName As String, ByVal value As String)
         ' The per-user key is the one written, and an ordinary user may not create a machine-wide one.
         Dim regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\An Original Idea\Webby")
-        If regKey Is Nothing Then
-            While regKey Is Nothing
-                ' until it can be created
-                regKey = Registry.CurrentUser.CreateSubKey("Software\An Original Idea\Webby\Extensions")
-            End While
-        End If
+        While regKey Is Nothing
+            ' until it can be created
+            regKey = Registry.CurrentUser.CreateSubKey("Software\An Original Idea\Webby\Extensions")
+        End While
         regKey.Close()
 
         Registry.SetValue("HKEY_CURRENT_USER\Software\An Original Idea\Webby\Extensions", settingName, value)
