@@ -27,12 +27,12 @@ Public NotInheritable Class MyWebBrowser
     ''' <summary>
     ''' These are WM_USER plus an offset and are posted to the control's own handle.
     ''' </summary>
-    Private Const DTM_ENABLESHRINK As Integer = &H400 + 107
-    Private Const DTM_FITTOWINDOW As Integer = &H400 + 108
-    Private Const DTM_ENABLESCRIPTING As Integer = &H400 + 115
-    Private Const DTM_ZOOMLEVEL As Integer = &H400 + 116
-    Private Const DTM_DOCUMENTDISPATCH As Integer = &H400 + 123
-    Private Const DTM_BROWSERDISPATCH As Integer = &H400 + 124
+    Private Const DTM_ENABLESHRINK As Integer = WM_USER + 107
+    Private Const DTM_FITTOWINDOW As Integer = WM_USER + 108
+    Private Const DTM_ENABLESCRIPTING As Integer = WM_USER + 115
+    Private Const DTM_ZOOMLEVEL As Integer = WM_USER + 116
+    Private Const DTM_DOCUMENTDISPATCH As Integer = WM_USER + 123
+    Private Const DTM_BROWSERDISPATCH As Integer = WM_USER + 124
     Private Const WM_USER As Integer = &H400
 #End Region
 
