@@ -21,7 +21,6 @@ Public NotInheritable Class Main
     ''' </summary>
     Private mbHistoryNavInProgress As Boolean = False
 #End Region
-#Region "new code"
 
     ''' <summary>
     ''' A menu entry for one tab. FormRef is the form it brings forward, and the type marks the
@@ -112,8 +111,6 @@ Public NotInheritable Class Main
             End Get
         End Property
     End Class
-
-#End Region
 
     Public Sub New()
         MyBase.New()

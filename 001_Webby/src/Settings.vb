@@ -14,7 +14,6 @@ Public Class Settings
     Public ShutdownRequired As Boolean = False
 
 #Region "General"
-    'DONE
 
     Private Sub lnkUseCurrent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkUseCurrent.Click
         Try
@@ -122,7 +121,6 @@ Public Class Settings
     End Sub
 #Region "Populate"
     Private Sub mPopulate()
-        'DONE
         Try
             Dim moSettings As UserSettings = UserSettings.CurrentInstance
             DoUpdateTitle()
@@ -260,14 +258,12 @@ Public Class Settings
     End Sub
 
     Private Sub lnkGesturesReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkGesturesReset.Click
-        'DONE
         Gestures.DoReset()
         mPopulateGestures()
     End Sub
 
 
     Private Sub lnkGesturesAddNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkGesturesAddNew.Click
-        'DONE
         mAddNewBlankItem("")
     End Sub
 #End Region
