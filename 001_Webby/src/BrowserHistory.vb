@@ -44,22 +44,22 @@ Public Class BrowserHistory
         If Not CanGoForward Then Return ""
         miPos += 1
         ' A Queue has no indexer, so it is copied to an array to read the entry at miPos.
-        Dim msHistoryArray As String() = msHistory.ToArray
-        Return msHistoryArray(miPos)
+        Dim historyArray As String() = msHistory.ToArray
+        Return historyArray(miPos)
     End Function
 
     Public Function GoBack() As String
         If Not Me.CanGoBack Then Return ""
-        Dim msHistoryArray As String() = msHistory.ToArray
+        Dim historyArray As String() = msHistory.ToArray
         If miPos <> -1 Then
             miPos -= 1
         Else
             ' A position of -1 means the newest entry is showing, so going back goes to the
             ' second-newest. With 5 entries, miPos becomes 3.
-            miPos = msHistoryArray.GetUpperBound(0) - 1
+            miPos = historyArray.GetUpperBound(0) - 1
         End If
         If miPos > -1 Then
-            Return msHistoryArray(miPos)
+            Return historyArray(miPos)
         Else
             Return ""
         End If

@@ -100,22 +100,22 @@ Public NotInheritable Class ExtenderManager
             End Try
 
             For Each lomodule As System.Reflection.Module In loAssem.GetModules()
-                Dim loMods As Type()
+                Dim loTypes As Type()
                 Try
-                    loMods = lomodule.GetTypes()
+                    loTypes = lomodule.GetTypes()
                 Catch
                     ' A type whose assembly cannot be found, such as a missing dependency.
                     Return False
                 End Try
-                For Each oType As Type In loMods
+                For Each oType As Type In loTypes
                     If oType.IsClass Then
                         Dim loInts As Type() = oType.GetInterfaces()
                         If loInts IsNot Nothing Then
-                            For Each sInterface As Type In loInts
+                            For Each oInterface As Type In loInts
                                 ' The interface is matched by its simple name only. An
                                 ' IExtendWebby from another namespace also matches; the cast below
                                 ' then fails and returns False.
-                                If sInterface.Name = "IExtendWebby" Then lbFound = True
+                                If oInterface.Name = "IExtendWebby" Then lbFound = True
                             Next
                             If lbFound Then
                                 Try
@@ -175,7 +175,7 @@ Public NotInheritable Class ExtenderManager
     ''' <summary>
     ''' Returns "" when the attribute is missing, because the null Value access is caught.
     ''' </summary>
-    Private Shared Function msGetAttribute(ByVal xmlNode As XmlNode, ByVal attributeName As String) As String
+    Private Shared Function mGetAttribute(ByVal xmlNode As XmlNode, ByVal attributeName As String) As String
         Try
             Dim loTemp As XmlAttribute = xmlNode.Attributes(attributeName)
             Return loTemp.Value
@@ -214,14 +214,14 @@ Public NotInheritable Class ExtenderManager
 
                     For Each xlNode As XmlNode In xmlDoc.DocumentElement.ChildNodes
                         Dim loItem As New ExtenderItem
-                        loItem.ExtenderName = msGetAttribute(xlNode, "ExtenderName")
-                        loItem.Filename = msGetAttribute(xlNode, "Filename")
+                        loItem.ExtenderName = mGetAttribute(xlNode, "ExtenderName")
+                        loItem.Filename = mGetAttribute(xlNode, "Filename")
                         ' A missing or non-numeric Seq throws here and ends the whole parse. Items
                         ' already added stay in the list.
-                        loItem.Seq = CInt(msGetAttribute(xlNode, "Seq"))
+                        loItem.Seq = CInt(mGetAttribute(xlNode, "Seq"))
                         ' Only "Y" counts as true. A missing attribute means False.
-                        loItem.Visible = msGetAttribute(xlNode, "Visible") = "Y"
-                        loItem.Del = msGetAttribute(xlNode, "Del") = "Y"
+                        loItem.Visible = mGetAttribute(xlNode, "Visible") = "Y"
+                        loItem.Del = mGetAttribute(xlNode, "Del") = "Y"
                         em.ExtenderItems.Add(loItem)
                     Next
                 Catch ex As Exception

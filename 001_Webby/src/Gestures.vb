@@ -21,21 +21,21 @@ Public Class Gestures
     Private Shared moGestures As Gestures
     Public Shared Function DoRead() As Gestures
         Dim result As Gestures = Nothing
-        Dim DoStr As String = UserSettings.CurrentInstance.DoGet("Gestures", "")
-        If DoStr <> "" Then
+        Dim sGestures As String = UserSettings.CurrentInstance.DoGet("Gestures", "")
+        If sGestures <> "" Then
             Try
                 Dim xs As New System.Xml.Serialization.XmlSerializer(GetType(Gestures))
-                result = CType(xs.Deserialize(New System.IO.StringReader(DoStr)), Gestures)
+                result = CType(xs.Deserialize(New System.IO.StringReader(sGestures)), Gestures)
             Catch e As Exception
                 Webby.Aer.ReportEx("Failed to deserialise gestures", e)
                 DoReset()
-                DoStr = ""
+                sGestures = ""
             End Try
         End If
 
         ' Empty means nothing was saved or the saved value failed to load. Either way the built-in
         ' defaults apply.
-        If DoStr = "" Then
+        If sGestures = "" Then
             result = New Gestures
             result.Add(New GestureItem(Action.Back, "L"))
             result.Add(New GestureItem(Action.Forward, "R"))

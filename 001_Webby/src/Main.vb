@@ -244,13 +244,13 @@ Public NotInheritable Class Main
         Try
             If BrowserForms.Count = 1 Then Exit Sub
             Dim iIndex As Integer = BrowserForms.IndexOf(Me)
-            Dim iPrev As Integer = iIndex
+            Dim iNext As Integer = iIndex
             If iIndex = 0 Then
-                iPrev = BrowserForms.Count - 1
+                iNext = BrowserForms.Count - 1
             Else
-                iPrev -= 1
+                iNext -= 1
             End If
-            BrowserForms(iPrev).Activate()
+            BrowserForms(iNext).Activate()
         Catch ex As Exception
             Aer.ReportEx(ex)
         End Try
@@ -413,16 +413,16 @@ Public NotInheritable Class Main
                 Me.mnuTabs.MenuItems.Remove(oMenuItem)
             Next
 
-            For Each oBrowfom As Form In BrowserForms
+            For Each oBrowserForm As Form In BrowserForms
                 ' Only visible forms are listed, so the hidden first form does not appear. The
                 ' current tab is checked.
-                If oBrowfom.Visible Then
+                If oBrowserForm.Visible Then
                     Dim oNewMenu As New WinMenuItem
-                    oNewMenu.Text = oBrowfom.Text
-                    If oBrowfom Is Me Then
+                    oNewMenu.Text = oBrowserForm.Text
+                    If oBrowserForm Is Me Then
                         oNewMenu.Checked = True
                     End If
-                    oNewMenu.FormRef = oBrowfom
+                    oNewMenu.FormRef = oBrowserForm
                     Me.mnuTabs.MenuItems.Add(oNewMenu)
                     AddHandler oNewMenu.Click, AddressOf Me.mBrowserItemClick
                 End If
@@ -546,11 +546,11 @@ Public NotInheritable Class Main
         Try
             ' Rebuilt on every View popup from MicroBrowser's current providers.
             mnuViewFitToScreen.MenuItems.Clear()
-            For Each sCurrValue As MicroBrowser.BrowserProvider In MicroBrowser.CurrentInstance().Values
-                mnuViewFitToScreen.MenuItems.Add(New mScreenFitMenuItem(sCurrValue.Name, Me))
+            For Each oProvider As MicroBrowser.BrowserProvider In MicroBrowser.CurrentInstance().Values
+                mnuViewFitToScreen.MenuItems.Add(New mScreenFitMenuItem(oProvider.Name, Me))
                 ' A separator follows the "Desktop" entry. Check marks are set by matching item
                 ' text with FitToScreenMode, so entries need distinct names.
-                If sCurrValue.Name = "Desktop" Then
+                If oProvider.Name = "Desktop" Then
                     Dim oNewMenu As New MenuItem
                     oNewMenu.Text = "-"
                     mnuViewFitToScreen.MenuItems.Add(oNewMenu)

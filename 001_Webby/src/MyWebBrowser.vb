@@ -111,9 +111,9 @@ Public NotInheritable Class MyWebBrowser
                 If Url Is Nothing Then
                     Return
                 Else
-                    Dim loUri As String = Url.ToString
+                    Dim lsUrl As String = Url.ToString
                     Url = Nothing
-                    Url = New Uri(loUri)
+                    Url = New Uri(lsUrl)
                 End If
             End If
         End Try

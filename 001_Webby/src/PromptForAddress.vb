@@ -24,7 +24,7 @@ Public Class PromptForAddress
             Not prUrl.StartsWith("\") Then
             prUrl = "http://" + prUrl
         End If
-        Dim prSchema As String
+        Dim prListedUrl As String
         Dim prUri As Uri = Nothing
         If Not Uri.TryCreate(prUrl, UriKind.Absolute, prUri) Then
             MsgBox("Sorry I don't understand that Url format.  Please try again")
@@ -33,8 +33,8 @@ Public Class PromptForAddress
             Url = prUrl
             Dim prFound As Boolean = False
             ' An address is added to the history only if it parsed and is not already listed.
-            For Each prSchema In cboUrl.Items
-                If prSchema = Url Then
+            For Each prListedUrl In cboUrl.Items
+                If prListedUrl = Url Then
                     prFound = True
                     Exit For
                 End If

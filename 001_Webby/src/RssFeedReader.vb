@@ -133,10 +133,10 @@ Public Class RssFeed
                 'an exception so we had to do it this way.
                 Dim context As New XmlParserContext(Nothing, Nothing, _
                     "", Xml.XmlSpace.Default, Text.Encoding.GetEncoding("ISO-8859-1"))
-                Dim ofreader As New XmlTextReader(stream, Xml.XmlNodeType.Document, context)
-                ofreader.XmlResolver = Nothing
+                Dim isoReader As New XmlTextReader(stream, Xml.XmlNodeType.Document, context)
+                isoReader.XmlResolver = Nothing
 
-                rssXml.Load(ofreader)
+                rssXml.Load(isoReader)
             Else
                 rssXml.Load(stream)
             End If

@@ -36,7 +36,7 @@ Public Class RssReader
             Dim xtr As New XmlTextReader(sr)
             wr = Nothing
             Dim nAnchorCounter As Integer = 0
-            Dim state As MicroBrowser.BrowserProvider = MicroBrowser.CurrentInstance()(UserSettings.CurrentInstance.FitToScreenMode)
+            Dim provider As MicroBrowser.BrowserProvider = MicroBrowser.CurrentInstance()(UserSettings.CurrentInstance.FitToScreenMode)
             xtr.WhitespaceHandling = WhitespaceHandling.None
             Dim doc As New XmlDocument()
             Do While xtr.Read()
@@ -58,7 +58,7 @@ Public Class RssReader
                     Loop
                     'if we're not authed against the primary site, route through the proxy
                     If Not bIsAuth Then
-                        sLink = state.CreateUrl(sLink)
+                        sLink = provider.CreateUrl(sLink)
                     End If
 
                     sbHead.Append("<TITLE>")
@@ -87,7 +87,7 @@ Public Class RssReader
 
                         sTitle = Nd("title").InnerText
                         sLink = Nd("link").InnerText
-                        If Not bIsAuth Then sLink = state.CreateUrl(sLink)
+                        If Not bIsAuth Then sLink = provider.CreateUrl(sLink)
                         sDescr = Nd("description").InnerText
                         Try
                             sPubDt = Nd("pubDate").InnerText

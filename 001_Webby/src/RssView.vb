@@ -134,11 +134,11 @@ Public Class RssView
     Private Sub lnkAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkAdd.Click
         Try
             Me.pnlAdd.Visible = False
-            Dim ss As String = Me.txtAddUrl.Text
+            Dim sUrl As String = Me.txtAddUrl.Text
             ' The box is cleared before the empty check so the panel always reopens blank.
             Me.txtAddUrl.Text = ""
-            If ss = "" Then Return
-            If Me.moSubs.DoVisualAddRssFeed(ss) Then
+            If sUrl = "" Then Return
+            If Me.moSubs.DoVisualAddRssFeed(sUrl) Then
                 Me.mPopulate()
             End If
 

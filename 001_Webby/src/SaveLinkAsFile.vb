@@ -26,7 +26,7 @@ Public Class SaveLinkAsFile
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         If Me.lstListOfLinks.SelectedItem IsNot Nothing Then
             ' Each list entry holds the absolute URL built when the list was filled.
-            Dim msUrl As String = CType(Me.lstListOfLinks.SelectedItem, mListItem).Url
+            Dim lsUrl As String = CType(Me.lstListOfLinks.SelectedItem, mListItem).Url
             '
             '   Get the extension and filename of the page being saved
             '
@@ -42,7 +42,7 @@ Public Class SaveLinkAsFile
             ' Example: "pdf|*.pdf|Any Name|*.*".
             loDialog.Filter = loExt & "|*." & loExt & "|Any Name|*.*"
             If loDialog.ShowDialog = DialogResult.OK Then
-                Me.mSaveToFile(msUrl, loDialog.FileName)
+                Me.mSaveToFile(lsUrl, loDialog.FileName)
             End If
         End If
         ' Closes whether or not a link was chosen or saved.
@@ -62,17 +62,17 @@ Public Class SaveLinkAsFile
     End Function
 
     Private Sub mSaveToFile(ByVal url As String, ByVal filename As String)
-        Dim loGetRequest As Byte()
-        loGetRequest = BrowserServices.DoGetFileBytes(url)
+        Dim loBytes As Byte()
+        loBytes = BrowserServices.DoGetFileBytes(url)
         ' When no bytes come back, no file is created.
-        If loGetRequest Is Nothing Then Exit Sub
+        If loBytes Is Nothing Then Exit Sub
 
         Dim loWriter As System.IO.FileStream
         ' Overwrites a file already at that path.
         loWriter = System.IO.File.Create(filename)
 
         Try
-            loWriter.Write(loGetRequest, 0, loGetRequest.Length)
+            loWriter.Write(loBytes, 0, loBytes.Length)
         Finally
             loWriter.Close()
         End Try

@@ -90,18 +90,17 @@ Public NotInheritable Class SoftwareMaintenance
     Public Shared Function DoGetFirstPage() As String
         Dim savedVersion As String = UserSettings.CurrentInstance.DoGet("CurrentVersion", "")
         ' The start page is shown once after a version change. The version is recorded only when
-        ' the DNS lookup succeeds, so launches without a connection try again next time. bCurrent
-        ' is True when the lookup failed.
+        ' the DNS lookup succeeds, so launches without a connection try again next time.
         If savedVersion <> mGetVersionString() Then
             'Current version isn't current version
-            Dim bCurrent As Boolean = False 'is there an internet connection?
+            Dim bNoConnection As Boolean = False
             Try
                 System.Net.Dns.GetHostEntry("www.minibrowserhome.example")
             Catch
-                bCurrent = True
+                bNoConnection = True
             End Try
             'If we can contact our server
-            If Not bCurrent Then
+            If Not bNoConnection Then
                 UserSettings.CurrentInstance.DoSet("CurrentVersion", mGetVersionString)
                 Return mcWebbyStartUrl
             End If
