@@ -46,7 +46,6 @@ Public NotInheritable Class BrowserServices
         'in web addresses, we really want to get the mime
         'type as a file extension.  We do this through
         'the web response object.
-        Dim ResponseStream() As Byte = Nothing
         Dim contentType As String = ""
         Try
             Dim req As Net.WebRequest = Net.WebRequest.Create(url)

@@ -177,8 +177,7 @@ Public NotInheritable Class ExtenderManager
     ''' </summary>
     Private Shared Function mGetAttribute(ByVal xmlNode As XmlNode, ByVal attributeName As String) As String
         Try
-            Dim loTemp As XmlAttribute = xmlNode.Attributes(attributeName)
-            Return loTemp.Value
+            Return xmlNode.Attributes(attributeName).Value
         Catch
             Return ""
         End Try
@@ -239,9 +238,8 @@ Public NotInheritable Class ExtenderManager
 
         ' The listing is taken before Clean. A file deleted there is still listed, but its DoLoad
         ' fails, so it is not added back.
-        Dim saFilenames As String() = Directory.GetFiles(extenderFolder, "*.*")
         Dim filenames As New List(Of String)
-        filenames.AddRange(saFilenames)
+        filenames.AddRange(Directory.GetFiles(extenderFolder, "*.*"))
 
         em.Clean()
 

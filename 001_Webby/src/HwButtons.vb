@@ -62,9 +62,8 @@ Public Class HwButtons
 
     Public ReadOnly Property CountOfActiveButtons() As Integer
         Get
-            Dim loHwButtons As HwButtons = Me
             Dim liCount As Integer = 0
-            For Each oButton As HwButtonItem In loHwButtons
+            For Each oButton As HwButtonItem In Me
                 ' Compares by Text, so any action whose text equals None's counts as inactive.
                 If oButton.Action.Text <> Action.None.Text Then
                     liCount += 1
@@ -113,8 +112,7 @@ Public Class HwButtons
     End Sub
 
     Public Function GetAction(ByVal hwButton As HardwareKeys) As Action
-        Dim loHwButtons As HwButtons = Me
-        For Each oButton As HwButtonItem In loHwButtons
+        For Each oButton As HwButtonItem In Me
             If oButton.HardwareButton = hwButton Then
                 Return oButton.Action
             End If

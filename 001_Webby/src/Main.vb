@@ -1321,8 +1321,7 @@ Public NotInheritable Class Main
 
             Next
 
-            sGestures = mStripDups(sGestures)
-            Return sGestures
+            Return mStripDups(sGestures)
         End Function
 
         ''' <summary>

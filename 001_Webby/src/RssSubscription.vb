@@ -275,8 +275,7 @@ Public Class RssSubscription
 
     End Property
     Private Function mGetFilename() As String
-        Dim strDir As String = Path.Combine(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.ManifestModule.FullyQualifiedName), "subs.xml")
-        Return strDir
+        Return Path.Combine(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.ManifestModule.FullyQualifiedName), "subs.xml")
     End Function
 
     Public Sub DoReset()

@@ -53,8 +53,7 @@ Public Class SaveLinkAsFile
         Dim liLastDot As Integer = url.LastIndexOf(".")
         Dim liLastSlash As Integer = url.LastIndexOf("/")
         If liLastSlash > liLastDot OrElse liLastDot = -1 Then Return "Untitled"
-        Dim lsFilename As String = url.Substring(liLastSlash + 1, url.Length - (url.Length - liLastDot) - liLastSlash - 1)
-        Return lsFilename
+        Return url.Substring(liLastSlash + 1, url.Length - (url.Length - liLastDot) - liLastSlash - 1)
     End Function
 
     Private Function mGetExt(ByVal url As String) As String
@@ -104,7 +103,7 @@ Public Class SaveLinkAsFile
         ' only the links kept.
         For Each loMatch As Match In loResult
             Try
-                Dim lsText As String = CType(Me.mGetText(loMatch.Groups(3).Value), String)
+                Dim lsText As String = Me.mGetText(loMatch.Groups(3).Value)
                 Dim lsLink As String = Me.mExpandLink(loMatch.Groups(2).Value)
                 If lsLink IsNot Nothing AndAlso lsText IsNot Nothing Then
                     liLinkNo = liLinkNo + 1
@@ -116,7 +115,7 @@ Public Class SaveLinkAsFile
         Next
     End Sub
 
-    Private Function mGetText(ByVal someHtml As String)
+    Private Function mGetText(ByVal someHtml As String) As String
         ' Strips tags inside the anchor text, so "<b>Next</b>" shows as "Next".
         Return Regex.Replace(someHtml, "<(.|\n)*?>", "")
     End Function
