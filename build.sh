@@ -4,7 +4,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build Webby.slnx -nologo -v quiet
-for out in 001_Webby/src/bin/Debug/net48 001_Webby/tests/bin/Debug/net48; do
+for out in Webby/src/bin/Debug/net48 Webby/tests/bin/Debug/net48; do
     gcc -shared -fPIC -Wall -o "$out/libcoredll.so" stubs/coredll/coredll.c
     cp "$out/libcoredll.so" "$out/libCoredll.so"
     cp stubs/mono-webkit/bin/Debug/net48/mono-webkit.dll "$out/"

@@ -6,7 +6,7 @@ set -euo pipefail
 here="$(cd "$(dirname "$0")" && pwd)"
 site="$here/bin/site"
 mkdir -p "$site"
-cp "$here/../../001_Webby/src/bin/Debug/net48/Webby.exe" "$site/Webby.exe"
+cp "$here/../../Webby/src/bin/Debug/net48/Webby.exe" "$site/Webby.exe"
 if [ -n "${1:-}" ]; then
     sed "s#<version>.*</version>#<version>$1</version>#" "$here/latestwebby.xml" > "$site/latestwebby.xml"
 else
