@@ -7,9 +7,9 @@ Imports Microsoft.Win32
 Public NotInheritable Class BrowserServices
 
     Public Shared Sub DoCleanupTemporaryFiles()
-        Dim sIieDir As String = TemporaryInternetFiles()
-        If sIieDir = "" Then Exit Sub
-        mDeleteDir(sIieDir)
+        Dim sCacheDir As String = TemporaryInternetFiles()
+        If sCacheDir = "" Then Exit Sub
+        mDeleteDir(sCacheDir)
     End Sub
 
     ''' <summary>
@@ -34,8 +34,8 @@ Public NotInheritable Class BrowserServices
         Try
             ' The result is "" when the Cache value is absent. DoCleanupTemporaryFiles then does
             ' nothing.
-            Dim sIieDir As String = Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", "Cache", "")
-            TemporaryInternetFiles = sIieDir
+            Dim sCacheDir As String = Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", "Cache", "")
+            TemporaryInternetFiles = sCacheDir
         Catch ex As System.Exception
             TemporaryInternetFiles = ""
         End Try

@@ -73,10 +73,10 @@ Public Class Favorites
     Private Shared Function mGetSpecialFolderPath(ByVal folder As ceFolders) As String
         ' A 512-character buffer that the native call writes the path into.
         Dim sMyPath As String = New String(" ", 512)
-        Dim created As Boolean
+        Dim found As Boolean
         Try
-            created = SHGetSpecialFolderPath(0, sMyPath, folder, False)
-            If created = False Then Return Nothing
+            found = SHGetSpecialFolderPath(0, sMyPath, folder, False)
+            If found = False Then Return Nothing
         Catch ex As System.Exception
 
             Return Nothing

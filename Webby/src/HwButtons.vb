@@ -74,14 +74,14 @@ Public Class HwButtons
     End Property
 
     Public Shared Function DoRead() As HwButtons
-        Dim doHwButtons As HwButtons = Nothing
+        Dim result As HwButtons = Nothing
 
         Dim sHwButtons As String = UserSettings.CurrentInstance.DoGet("HwButtons", "")
 
         If sHwButtons <> "" Then
             Try
                 Dim xs As New XmlSerializer(GetType(HwButtons))
-                doHwButtons = CType(xs.Deserialize(New StringReader(sHwButtons)), HwButtons)
+                result = CType(xs.Deserialize(New StringReader(sHwButtons)), HwButtons)
             Catch ex As Exception
                 Aer.ReportEx("Failed to deserialise HwButtons", ex)
                 ' Resetting ensures the defaults below are built, since sHwButtons is then "".
@@ -91,17 +91,17 @@ Public Class HwButtons
         End If
 
         If sHwButtons = "" Then
-            doHwButtons = New HwButtons
+            result = New HwButtons
             ' Defaults: ApplicationKey1 to 6, each with no action.
-            doHwButtons.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey1))
-            doHwButtons.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey2))
-            doHwButtons.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey3))
-            doHwButtons.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey4))
-            doHwButtons.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey5))
-            doHwButtons.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey6))
+            result.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey1))
+            result.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey2))
+            result.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey3))
+            result.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey4))
+            result.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey5))
+            result.Add(New HwButtonItem(Action.None, HardwareKeys.ApplicationKey6))
         End If
 
-        Return doHwButtons
+        Return result
     End Function
 
     Public Shared Sub DoSave(ByVal HwButtons As HwButtons)

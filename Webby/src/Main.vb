@@ -1162,7 +1162,7 @@ Public NotInheritable Class Main
 
 #Region "Gesture"
 
-    Partial Public Class GestureRecogniser
+    Public Class GestureRecogniser
 
         Public Class GestureMadeArgs
             Inherits EventArgs

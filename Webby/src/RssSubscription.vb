@@ -61,7 +61,7 @@ Public Class RssSubscription
                 End Set
             End Property
             <XmlAttribute("p")> _
-            Public Property mPassword() As String
+            Public Property StoredPassword() As String
                 Get
                     Return msPassword
                 End Get

@@ -11,7 +11,7 @@ Public Class RssView
         Try
             If Me.lstRss.SelectedIndices.Count < 1 Then Return
 
-            Me.Mommy.Browser.Url = New System.Uri(Me.moCurrentItem.GetLocalPath)
+            Me.Mommy.Browser.Url = New System.Uri(Me.mGetCurrentItem.GetLocalPath)
             ' Closed once the list's mouse handling has returned: Mono still runs it after the
             ' context menu, and it failed on the disposed list.
             Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
@@ -20,7 +20,7 @@ Public Class RssView
         End Try
     End Sub
 
-    Private Function moCurrentItem() As RssSubscription.RssSubs.RssSubsItem
+    Private Function mGetCurrentItem() As RssSubscription.RssSubs.RssSubsItem
         ' Callers must first check that SelectedIndices is not empty, or index 0 throws.
         Return CType(Me.lstRss.Items(Me.lstRss.SelectedIndices(0)), RssViewItem).Rss
     End Function
@@ -30,7 +30,7 @@ Public Class RssView
         Try
             If Me.lstRss.SelectedIndices.Count < 1 Then Return
 
-            Me.moSubs.Items.Remove(Me.moCurrentItem)
+            Me.moSubs.Items.Remove(Me.mGetCurrentItem)
             Me.mPopulate()
         Catch ex As Exception
             Aer.ReportEx(ex)
@@ -94,13 +94,13 @@ Public Class RssView
     Private Sub mnuRssContextDescr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRssContextDescr.Click
         If Me.lstRss.SelectedIndices.Count < 1 Then Return
 
-        Me.moSubs.DoShowChangeDetails(Me.moCurrentItem)
+        Me.moSubs.DoShowChangeDetails(Me.mGetCurrentItem)
     End Sub
 
 
     Private Sub mnuRssContextUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRssContextUpdate.Click
         If Me.lstRss.SelectedIndices.Count < 1 Then Return
-        Me.moCurrentItem.DoRefresh()
+        Me.mGetCurrentItem.DoRefresh()
     End Sub
 
 
