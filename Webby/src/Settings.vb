@@ -59,34 +59,31 @@ Public Class Settings
 
     Private Sub lnkCheckForUpdates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkCheckForUpdates.Click
         Dim mrUpdatedProgrammePrompt As MsgBoxResult
-        Try
-            If SoftwareMaintenance.DoLookForNewerVersion Then
-                mrUpdatedProgrammePrompt = MsgBox("A newer version of this program is now available.  Would you like to update the current version now?", MsgBoxStyle.YesNo)
-                If mrUpdatedProgrammePrompt = MsgBoxResult.Yes Then
-                    'Call Auto-update and get the program installed
-                    Dim ou As AutomaticUpdate = New Webby.AutomaticUpdate
-                    ou.DoUpdate()
-                    ' ShutdownRequired is set before Close so the caller can read it once this
-                    ' form has closed.
-                    ShutdownRequired = True
-                    Close()
-                    ' Nothing more is asked while the program shuts down for the update.
-                    Exit Sub
-                End If
-
-                mrUpdatedProgrammePrompt = MsgBox("Would you like to see what's new?", MsgBoxStyle.YesNo)
-                If mrUpdatedProgrammePrompt = MsgBoxResult.Yes Then
-                    UrlRedirect = "http://webby.browserhome.example"
-                    ' Only this path sets DialogResult to OK; the other redirects close without
-                    ' setting it.
-                    DialogResult = Windows.Forms.DialogResult.OK
-                    Close()
-                End If
-            Else
-                MsgBox("No further updates are required.  You have the latest version.")
+        If SoftwareMaintenance.DoLookForNewerVersion Then
+            mrUpdatedProgrammePrompt = MsgBox("A newer version of this program is now available.  Would you like to update the current version now?", MsgBoxStyle.YesNo)
+            If mrUpdatedProgrammePrompt = MsgBoxResult.Yes Then
+                'Call Auto-update and get the program installed
+                Dim ou As AutomaticUpdate = New Webby.AutomaticUpdate
+                ou.DoUpdate()
+                ' ShutdownRequired is set before Close so the caller can read it once this
+                ' form has closed.
+                ShutdownRequired = True
+                Close()
+                ' Nothing more is asked while the program shuts down for the update.
+                Exit Sub
             End If
-        Finally
-        End Try
+
+            mrUpdatedProgrammePrompt = MsgBox("Would you like to see what's new?", MsgBoxStyle.YesNo)
+            If mrUpdatedProgrammePrompt = MsgBoxResult.Yes Then
+                UrlRedirect = "http://webby.browserhome.example"
+                ' Only this path sets DialogResult to OK; the other redirects close without
+                ' setting it.
+                DialogResult = Windows.Forms.DialogResult.OK
+                Close()
+            End If
+        Else
+            MsgBox("No further updates are required.  You have the latest version.")
+        End If
     End Sub
 
     Private Sub lnkStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkStart.Click
