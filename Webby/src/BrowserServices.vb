@@ -34,8 +34,7 @@ Public NotInheritable Class BrowserServices
         Try
             ' The result is "" when the Cache value is absent. DoCleanupTemporaryFiles then does
             ' nothing.
-            Dim sCacheDir As String = Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", "Cache", "")
-            TemporaryInternetFiles = sCacheDir
+            TemporaryInternetFiles = Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", "Cache", "")
         Catch ex As System.Exception
             TemporaryInternetFiles = ""
         End Try
